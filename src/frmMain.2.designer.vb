@@ -1,0 +1,51 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkAllCons As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAllRefs As System.Windows.Forms.CheckBox
+    Friend WithEvents popupFileSepaRef As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents popupFileRefReplace As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRefReplace As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSepa3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbSepa0 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ofdFile As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents mnuCmdReplaceCheck As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCmdSepa0 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileOpenUsing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileOpenRefer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileOpenUsing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileOpenRefer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileShowUsing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileShowUsing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileShowRefer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileShowRefer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileShow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileShow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tlpDirsL As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents cbPjL As System.Windows.Forms.ComboBox
+    Friend WithEvents btnUpDirL As System.Windows.Forms.Button
+    Friend WithEvents btnTopDirL As System.Windows.Forms.Button
+    Friend WithEvents tlpDirsR As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents cbPjR As System.Windows.Forms.ComboBox
+    Friend WithEvents btnUpDirR As System.Windows.Forms.Button
+    Friend WithEvents btnTopDirR As System.Windows.Forms.Button
+    Friend WithEvents mnuSelOnlyPart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSelOnlyDraw As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSelAssmPart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnShowFocusedItemL As System.Windows.Forms.Button
+    Friend WithEvents btnShowFocusedItemR As System.Windows.Forms.Button
+    Friend WithEvents mnuFileDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupFileDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblFileDelete As System.Windows.Forms.Label
+    Friend WithEvents lblSepa5 As System.Windows.Forms.Label
+    Friend WithEvents tsbSepa1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuCmdOldVerDel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbOlVerDel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuCmdNewVerDel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCmdSepa1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbNewVerDel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSepa2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbPreview As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuSettsShowImage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ilPanels As System.Windows.Forms.ImageList
+End Class
