@@ -201,7 +201,7 @@ Partial Public Class frmMain
         maxItems = -1
 
         ' Если передан корень диска без обратной косой черты
-        If sDir.IndexOf("\"c) < 0 Then sDir += "\"
+        If sDir.IndexOf(Path.DirectorySeparatorChar) < 0 Then sDir += Path.DirectorySeparatorChar
 
         ' Считываем массивы папок и файлов с полными путями
         mArrFolds = Directory.GetDirectories(sDir)

@@ -52,7 +52,7 @@ Partial Public Class frmMain
     Private msSelectedPath As String = ""
     Private mbGoToFold As Boolean = False
     Private mbGoToFile As Boolean = False
-    Private mbLoad As Boolean = False
+    Private mbLoad As Boolean = True
     Private bPreviewChecked As Boolean = False
 #End Region
 

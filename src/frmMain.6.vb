@@ -349,7 +349,7 @@ Partial Public Class frmMain
             lvRefs.Items(0).Text = "Поиск файлов Autodesk Inventor ..."
             Me.Refresh()
 
-            raFiles = DirectoryGetFiles(gsProjectsPath & "\", "*.i??", SearchOption.AllDirectories)
+            raFiles = DirectoryGetFiles(gsProjectsPath & Path.DirectorySeparatorChar, "*.i??", SearchOption.AllDirectories)
 
         End If
 
@@ -389,7 +389,7 @@ Partial Public Class frmMain
                         Continue For
                     End If
 
-                    If isUpper Like "*\OLDVERSIONS\*" Then
+                    If isUpper Like "*[\/]OLDVERSIONS[\/]*" Then
                         Continue For
                     End If
 

@@ -420,7 +420,7 @@ TheExit:
         If lvi Then Call FileWriteProjectsPathTXT()
     End Sub
     Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
-        Application.Exit()
+        System.Windows.Forms.Application.Exit()
     End Sub
 #End Region
 #Region "Меню Выделить"

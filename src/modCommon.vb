@@ -139,6 +139,7 @@ Module modCommon
     End Function
 
     Public Sub Main()
+        Application.Run(frmMain)
     End Sub
 
     Public Function GetIconHandle(ByRef ffn As String) As Integer

@@ -1234,7 +1234,7 @@ CloseDocument:
 
       If AppExit() Then Return Nothing
 
-      arrObjects = DirectoryGetDirs(gsProjectsPath & "\", sSearchPattern, IO.SearchOption.AllDirectories)
+      arrObjects = DirectoryGetDirs(gsProjectsPath & IO.Path.DirectorySeparatorChar, sSearchPattern, IO.SearchOption.AllDirectories)
 
       If ArrayIsEmpty(arrObjects) = False Then iDirsCount = arrObjects.Length
 
@@ -1292,7 +1292,7 @@ CloseDocument:
 
       If AppExit() Then Return Nothing
 
-      arrObjects = DirectoryGetFiles(gsProjectsPath & "\", sSearchPattern, IO.SearchOption.AllDirectories)
+      arrObjects = DirectoryGetFiles(gsProjectsPath & IO.Path.DirectorySeparatorChar, sSearchPattern, IO.SearchOption.AllDirectories)
 
     End If
 
@@ -1487,7 +1487,7 @@ CloseDocument:
   ''' </summary>
   Public Function ProjectsPathTXT() As String
 
-    Return gsProjectsPath.Replace(COLON, "").Replace("\", "%") & EXT_TXT
+    Return gsProjectsPath.Replace(COLON, "").Replace(IO.Path.DirectorySeparatorChar, "%"c) & EXT_TXT
 
   End Function
 

@@ -1,0 +1,129 @@
+''' <summary>
+''' Starts the program's own frmMain (its default instance, as modCommon.Main does) on a fresh
+''' copy of stubs/Projects, and answers its modal boxes from a timer, in the order queued.
+''' </summary>
+Public Class Session
+    Implements IDisposable
+
+    Public ReadOnly Root As String
+    Public ReadOnly Projects As String
+    ''' <summary>The text of every box answered, in order.</summary>
+    Public ReadOnly Seen As New List(Of String)
+    Private ReadOnly mAnswers As New Queue(Of Func(Of Form, Boolean))
+    Private WithEvents mTimer As New Timer With {.Interval = 50}
+
+    Public Sub New()
+        Root = Path.Combine(Path.GetTempPath(), "belvevex-" & Guid.NewGuid.ToString("N"))
+        Projects = Path.Combine(Root, "Projects")
+        CopyDir(Path.Combine(RepoDir, "stubs", "Projects"), Projects)
+        Environment.SetEnvironmentVariable("INVENTOR_PROJECTS_PATH", Projects)
+        ' A session closed by an earlier test leaves these set; a new start begins without them.
+        gbAppExit = False : gbReadOnly = False
+        Dim sLogs As String = Path.Combine(Application.StartupPath, "LogFiles")
+        If Directory.Exists(sLogs) Then Directory.Delete(sLogs, True)
+        Try : DeleteSetting(Application.ProductName) : Catch : End Try
+        mTimer.Start()
+    End Sub
+
+    Public Shared ReadOnly Property RepoDir As String
+        Get
+            Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+            While Not Directory.Exists(Path.Combine(d, "stubs", "Projects"))
+                d = Path.GetDirectoryName(d.TrimEnd(Path.DirectorySeparatorChar))
+            End While
+            Return d
+        End Get
+    End Property
+
+    Private Shared Sub CopyDir(ByVal sFrom As String, ByVal sTo As String)
+        Directory.CreateDirectory(sTo)
+        For Each f In Directory.GetFiles(sFrom) : File.Copy(f, Path.Combine(sTo, Path.GetFileName(f))) : Next
+        For Each d In Directory.GetDirectories(sFrom) : CopyDir(d, Path.Combine(sTo, Path.GetFileName(d))) : Next
+    End Sub
+
+    ''' <summary>The path of a sample file, e.g. P("Project1/Part1.ipt").</summary>
+    Public Function P(ByVal sRel As String) As String
+        Return Path.Combine(Projects, sRel.Replace("/"c, Path.DirectorySeparatorChar))
+    End Function
+
+    ''' <summary>Queues an answer: the button, and for an input box the text typed first.</summary>
+    Public Function Answer(ByVal result As DialogResult, Optional ByVal sText As String = Nothing) As Session
+        mAnswers.Enqueue(Function(f As Form)
+                             If sText IsNot Nothing Then
+                                 For Each c As Control In f.Controls
+                                     If TypeOf c Is TextBox Then c.Text = sText
+                                 Next
+                             End If
+                             f.DialogResult = result
+                             Return True
+                         End Function)
+        Return Me
+    End Function
+
+    ''' <summary>Queues a custom answer, e.g. for a file dialog.</summary>
+    Public Function Answer(ByVal act As Func(Of Form, Boolean)) As Session
+        mAnswers.Enqueue(act)
+        Return Me
+    End Function
+
+    Public ReadOnly Property Pending As Integer
+        Get
+            Return mAnswers.Count
+        End Get
+    End Property
+
+    Private Sub mTimer_Tick(sender As Object, e As EventArgs) Handles mTimer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+            If Not f.Modal OrElse Not f.Visible Then Continue For
+            Seen.Add(BoxText(f))
+            If mAnswers.Count = 0 Then
+                f.DialogResult = DialogResult.Cancel ' an unexpected box: recorded and dismissed
+            Else
+                mAnswers.Dequeue()(f)
+            End If
+            Exit For
+        Next
+    End Sub
+
+    Private Shared Function BoxText(ByVal f As Form) As String
+        Dim fi = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If fi IsNot Nothing Then Return CStr(fi.GetValue(f))
+        Return String.Join(" ", f.Controls.OfType(Of Label).Select(Function(l) l.Text)) & " " & f.Text
+    End Function
+
+    ''' <summary>Shows the program's default frmMain as Application.Run does; Load runs inside.</summary>
+    Public Function Start() As frmMain
+        Dim frm As frmMain = My.MyProject.Forms.frmMain
+        frm.Show()
+        Pump()
+        Return frm
+    End Function
+
+    Public Shared Sub Pump(Optional ByVal ms As Integer = 200)
+        Dim t As Date = Date.Now.AddMilliseconds(ms)
+        While Date.Now < t
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    ''' <summary>Gives a list the keyboard focus, as a click does, and selects its item by name.</summary>
+    Public Shared Sub SelectItem(ByVal lv As ListView, ByVal sName As String)
+        lv.Focus()
+        Pump(100)
+        For Each lvi As ListViewItem In lv.SelectedItems.Cast(Of ListViewItem).ToArray : lvi.Selected = False : Next
+        Dim item As ListViewItem = lv.Items(sName)
+        Assert.NotNull(item)
+        item.Focused = True
+        item.Selected = True
+        Pump(100)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mTimer.Stop()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+            f.Dispose()
+        Next
+        Try : Directory.Delete(Root, True) : Catch : End Try
+    End Sub
+End Class
