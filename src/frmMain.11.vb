@@ -560,11 +560,11 @@ Partial Public Class frmMain
         Dim sPathInSelectedFolder As String = ""
         Select Case True
             Case bSelectedItemIsFolder  'Выбрана папка
-                ' The trailing "\" stops folder "C:\A" from matching paths under "C:\AB".
-                ffn += "\"
+                ' The trailing separator stops folder "C:\A" from matching paths under "C:\AB".
+                ffn += Path.DirectorySeparatorChar
             Case bSelectedItemIsFile AndAlso chkConsWithFileName.Checked 'Выбран файл и отмечен поиск
                 ' контейнеров с тем же именем файла
-                sPathInSelectedFolder = "*\" & Path.GetFileName(ffn)
+                sPathInSelectedFolder = "*[\/]" & Path.GetFileName(ffn)
         End Select
 
 

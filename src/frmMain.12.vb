@@ -155,12 +155,12 @@ Partial Public Class frmMain
         msLastDirL =
             GetSetting(gsAppName, "Settings", LAST_DIR_LEFT, "")
         Dim iLen As Int32 = msLastDirL.Length
-        ' A leading backslash is removed from the saved folder.
-        If iLen > 0 AndAlso msLastDirL.IndexOf("\"c) = 0 Then msLastDirL = msLastDirL.Substring(1)
+        ' A leading separator is removed from the saved folder.
+        If iLen > 0 AndAlso msLastDirL.IndexOf(Path.DirectorySeparatorChar) = 0 Then msLastDirL = msLastDirL.Substring(1)
         msLastDirR =
             GetSetting(gsAppName, "Settings", LAST_DIR_RIGHT, "")
         iLen = msLastDirR.Length
-        If iLen > 0 AndAlso msLastDirR.IndexOf("\"c) = 0 Then msLastDirR = msLastDirR.Substring(1)
+        If iLen > 0 AndAlso msLastDirR.IndexOf(Path.DirectorySeparatorChar) = 0 Then msLastDirR = msLastDirR.Substring(1)
         msLastActivePanelName =
             GetSetting(gsAppName, "Settings", LAST_ACTIVE_PANEL_NAME, LV_L)
         mbSplitFiftyFifty =

@@ -553,16 +553,16 @@ TheExit:
         ' The Like pattern keeps only files inside an OldVersions folder with a four-digit segment
         ' before a model extension, e.g. "OldVersions\shaft.0003.ipt".
         modWorkWithFiles.DeleteOldVerFiles("Поиск резервных копий моделей ...", "*.????.i??", _
-            "*\OldVersions\*?.####.[iI][dDpPaA][wWtTmM]", "Найдено резервных копий моделей — ", _
+            "*[\/]OldVersions[\/]*?.####.[iI][dDpPaA][wWtTmM]", "Найдено резервных копий моделей — ", _
             "Резервные копии моделей не найдены", "Удалено резервных копий моделей — ", _
             "Вы действительно хотите удалить" & vbNewLine & "все резервные копии моделей?")
         modWorkWithFiles.DeleteOldVerFiles("Поиск резервных копий файлов проектов ...", "*.ipj.bak", _
-            "*\OldVersions\*?.[iI][pP][jJ].[bB][aA][kK]", "Найдено резервных копий файлов проектов — ", _
+            "*[\/]OldVersions[\/]*?.[iI][pP][jJ].[bB][aA][kK]", "Найдено резервных копий файлов проектов — ", _
             "Резервные копии файлов проектов не найдены", "Удалено резервных копий файлов проектов — ", _
             "Вы действительно хотите удалить" & vbNewLine & "все резервные копии файлов проектов?")
         ' Empty OldVersions folders are removed after the backups, because deleting the backups is
         ' what can empty them.
-        modWorkWithFiles.DeleteOldVerDirs("Поиск пустых папок OldVersions ...", OLD_VERSIONS, "*\OldVersions*", _
+        modWorkWithFiles.DeleteOldVerDirs("Поиск пустых папок OldVersions ...", OLD_VERSIONS, "*[\/]OldVersions*", _
             "Найдено пустых папок OldVersions — ", _
             "Пустые папки OldVersions не найдены", "Удалено пустых папок OldVersions — ", _
             "Вы действительно хотите удалить" & vbNewLine & "все пустые папки OldVersions?")
@@ -573,13 +573,13 @@ TheExit:
         If MyBaseLoad() Then Exit Sub
         ' A count of zero means nothing was deleted, so the panels are not refilled.
         If modWorkWithFiles.DeleteFiles("Поиск файлов .newVer. ...", "*.newVer.i??", _
-            "*\*?.newVer.i??", "Файлы .newVer. не найдены", _
+            "*[\/]*?.newVer.i??", "Файлы .newVer. не найдены", _
                         "Удалено файлов .newVer. — ", ".newVer.") = 0 Then Exit Sub
         Call mnuCmdRefresh_Click(mnuCmdRefresh, Nothing)
     End Sub
     Private Sub mnuCmdLockfileDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCmdLockfileDel.Click
         If MyBaseLoad() Then Exit Sub
-        If modWorkWithFiles.DeleteFiles("Поиск файлов lockfile.lck ...", "lockfile.lck", "*\lockfile.lck", _
+        If modWorkWithFiles.DeleteFiles("Поиск файлов lockfile.lck ...", "lockfile.lck", "*[\/]lockfile.lck", _
                         "Файлы lockfile.lck не найднены", "Удалено файлов lockfile.lck — ", _
                         "lockfile.lck") = 0 Then Exit Sub
         Call mnuCmdRefresh_Click(mnuCmdRefresh, Nothing)

@@ -216,7 +216,7 @@ CloseContainer:
         Dim ip As Integer = ptIpj.Length
         Dim afnIPJ As String()
         ' Walks up from the deepest folder, returning the first .ipj found in the nearest folder.
-        ' Example: C:\A\B\x.ipt checks C:\A\B, then C:\A, then C:. The loop ends when no backslash
+        ' Example: C:\A\B\x.ipt checks C:\A\B, then C:\A, then C:. The loop ends when no separator
         ' is left before ip.
         While ip > 0
             afnIPJ = DirectoryGetFiles(ptIpj.Substring(0, ip), MASK_IPJ, IO.SearchOption.TopDirectoryOnly)
@@ -224,7 +224,7 @@ CloseContainer:
             Else
                 Return afnIPJ(0)
             End If
-            ip = ptIpj.LastIndexOf("\"c, ip - 1)
+            ip = ptIpj.LastIndexOf(IO.Path.DirectorySeparatorChar, ip - 1)
         End While
         Return ""
     End Function

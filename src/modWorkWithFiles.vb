@@ -1770,14 +1770,14 @@ CloseDocument:
   End Function
 
   ''' <summary>
-  ''' Trims at the last backslash until an existing folder is found. Example: "W:\A\B\C" with only
+  ''' Trims at the last separator until an existing folder is found. Example: "W:\A\B\C" with only
   ''' "W:\A" present gives "W:\A". Some ancestor must exist, otherwise Substring receives -1.
   ''' </summary>
   Public Function DirectoryExisting(ByVal fdn As String) As String
     ' Получаем нижний существующий путь.
 
     Do While DirectoryExists(fdn) = False
-      fdn = fdn.Substring(0, fdn.LastIndexOf(Chr(92)))
+      fdn = fdn.Substring(0, fdn.LastIndexOf(IO.Path.DirectorySeparatorChar))
     Loop
 
     Return fdn

@@ -113,8 +113,8 @@ Module modWorkWithXml
         ' Save XML file
         '-----------------------
         Try
-            ' !Note <file://...>
-            oDocXml.Save(oDocXml.BaseURI.Substring(8))
+            ' BaseURI is a file:// URI; its local path is the file that was loaded.
+            oDocXml.Save(New Uri(oDocXml.BaseURI).LocalPath)
             Return True
         Catch ex As Exception
             If bMess Then modCommon.MessExce("DocXmlSave", ex)

@@ -21,7 +21,11 @@ Public Class Session
         gbAppExit = False : gbReadOnly = False
         Dim sLogs As String = Path.Combine(Application.StartupPath, "LogFiles")
         If Directory.Exists(sLogs) Then Directory.Delete(sLogs, True)
-        Try : DeleteSetting(Application.ProductName) : Catch : End Try
+        Using k = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\VB and VBA Program Settings\BelveVex\Settings", True)
+            If k IsNot Nothing Then
+                For Each sName In k.GetValueNames : k.DeleteValue(sName) : Next
+            End If
+        End Using
         mTimer.Start()
     End Sub
 
@@ -118,6 +122,39 @@ Public Class Session
         item.Selected = True
         Pump(100)
     End Sub
+
+    ''' <summary>Raises a key press on a control, as the keyboard does.</summary>
+    Public Shared Sub PressKey(ByVal c As Control, ByVal ch As Char)
+        c.GetType.GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(c, {New KeyPressEventArgs(ch)})
+        Pump(100)
+    End Sub
+
+    ''' <summary>Starts in edit mode and answers the search report.</summary>
+    Public Function StartEditing() As frmMain
+        Answer(DialogResult.Yes).Answer(DialogResult.OK)
+        Dim frm = Start()
+        Assert.Equal(0, Pending)
+        Return frm
+    End Function
+
+    ''' <summary>Writes a stand-in document.</summary>
+    Public Sub WriteDoc(ByVal sRel As String, ByVal ParamArray lines() As String)
+        File.WriteAllLines(P(sRel), lines)
+    End Sub
+
+    ''' <summary>The full paths a document references, read back through the stand-in server.</summary>
+    Public Shared Function RefsOnDisk(ByVal ffn As String) As List(Of String)
+        Dim doc = New Inventor.ApprenticeServerComponentClass().Open(ffn)
+        Dim l As New List(Of String)
+        For Each r As Inventor.ReferencedFileDescriptor In doc.ReferencedFileDescriptors : l.Add(r.FullFileName) : Next
+        For Each r As Inventor.ReferencedOLEFileDescriptor In doc.ReferencedOLEFileDescriptors : l.Add(r.FullFileName) : Next
+        Return l
+    End Function
+
+    Public Shared Function Names(ByVal lv As ListView) As List(Of String)
+        Return lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Name).ToList
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         mTimer.Stop()
