@@ -127,8 +127,8 @@ Partial Public Class frmMain
 
         Dim newName As String
         While True
-            newName = InputBox(
-                    sPrompt, "Fenbeza Коммандер " & gsAppVer, oldName).Trim
+            newName = FocusKept(Function() InputBox(
+                    sPrompt, "Fenbeza Коммандер " & gsAppVer, oldName)).Trim
             If newName.Length = 0 Then Return ""
             If EntryNameIsValid(newName) Then Exit While
             If MessQues(INVALID_ENTRY_NAME, MessageBoxButtons.RetryCancel) = DialogResult.Cancel _

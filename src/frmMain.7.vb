@@ -279,7 +279,7 @@ TheExit:
         If lv.FocusedItem Is Nothing Then Exit Sub
         ' Strip the bullet marker shown in the column before offering the value for editing.
         sPartNumberOld = lv.FocusedItem.SubItems(4).Text.Replace("•", "")
-        sPartNumber = InputBox(INPUT_PART_NUMBER, "Модель Коммандер " & gsAppVer, sPartNumberOld, -1, -1)
+        sPartNumber = FocusKept(Function() InputBox(INPUT_PART_NUMBER, "Модель Коммандер " & gsAppVer, sPartNumberOld, -1, -1))
         ' An empty answer, which is also what Cancel returns, leaves the part number unchanged.
         ' Clearing it goes through mnuFileDeletePnum with "".
         If sPartNumber.Length = 0 Then Exit Sub

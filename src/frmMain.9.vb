@@ -323,7 +323,10 @@ Partial Public Class frmMain
 			With lv.SelectedItems(0)
 				.Focused = True
 				sPath = .Name
+				Dim bFocused As Boolean = lv.Focused
 				ShowImage(sPath)
+				' Under Mono the preview window keeps the keyboard focus; the list gets it back.
+				If bFocused AndAlso Not lv.Focused Then lv.Focus()
 				If lv.Name Like MASK_LV_LR Then
 					ShowRelativePath(sPath, .ImageKey)
 					If MyBaseLoad Then GoTo Ending

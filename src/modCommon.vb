@@ -278,21 +278,34 @@ Module modCommon
                  As DialogResult
 
         ' Every message box has the title LANMERO_R followed by the version.
-        Return MessageBox.Show(sText, LANMERO_R & " " & gsAppVer, mbb, MessageBoxIcon.Exclamation)
+        Return FocusKept(Function() MessageBox.Show(sText, LANMERO_R & " " & gsAppVer, mbb, MessageBoxIcon.Exclamation))
     End Function
 
     Public Function MessInfo(ByVal sText As String, _
                  Optional ByVal mbb As MessageBoxButtons = MessageBoxButtons.OK) _
                  As DialogResult
 
-        Return MessageBox.Show(sText, LANMERO_R & " " & gsAppVer, mbb, MessageBoxIcon.Information)
+        Return FocusKept(Function() MessageBox.Show(sText, LANMERO_R & " " & gsAppVer, mbb, MessageBoxIcon.Information))
     End Function
 
     Public Function MessQues(ByVal sText As String, _
                  Optional ByVal mbb As MessageBoxButtons = MessageBoxButtons.OK) _
                  As DialogResult
 
-        Return MessageBox.Show(sText, LANMERO_R & " " & gsAppVer, mbb, MessageBoxIcon.Question)
+        Return FocusKept(Function() MessageBox.Show(sText, LANMERO_R & " " & gsAppVer, mbb, MessageBoxIcon.Question))
+    End Function
+
+    ''' <summary>
+    ''' Under Mono a closed modal box leaves the keyboard focus on no control; the list that had it
+    ''' gets it back, as on Windows, so the commands that follow still find their list.
+    ''' </summary>
+    Public Function FocusKept(Of T)(ByVal show As Func(Of T)) As T
+        Dim lvHad As ListView = Nothing
+        For Each lv As ListView In {frmMain.lvL, frmMain.lvR, frmMain.lvCons, frmMain.lvRefs}
+            If lv.Focused Then lvHad = lv
+        Next
+        FocusKept = show()
+        If lvHad IsNot Nothing AndAlso Not lvHad.Focused Then lvHad.Focus()
     End Function
 
     ''' <summary>

@@ -800,7 +800,7 @@ CloseDocument:
 
   ''' <summary>
   ''' arrCons must not be Nothing and must be sorted for BinarySearch. The new item is appended at
-  ''' the end.
+  ''' the end and the array sorted again.
   ''' </summary>
   Public Sub ConToArray(ByRef arrCons() As String, _
                         ByVal ffnCon As String)
@@ -811,6 +811,7 @@ CloseDocument:
       ReDim Preserve arrCons(iCon)
 
       arrCons(iCon) = ffnCon
+      Array.Sort(arrCons, StringComparer.CurrentCultureIgnoreCase)
     End If
 
   End Sub

@@ -113,8 +113,10 @@ Public Class Session
 
     ''' <summary>Gives a list the keyboard focus, as a click does, and selects its item by name.</summary>
     Public Shared Sub SelectItem(ByVal lv As ListView, ByVal sName As String)
+        lv.FindForm.Activate()
         lv.Focus()
         Pump(100)
+        Assert.True(lv.Focused)
         For Each lvi As ListViewItem In lv.SelectedItems.Cast(Of ListViewItem).ToArray : lvi.Selected = False : Next
         Dim item As ListViewItem = lv.Items(sName)
         Assert.NotNull(item)
