@@ -70,6 +70,25 @@ Public Class Session
         Return Me
     End Function
 
+    ''' <summary>Queues the choice of a file in a file dialog: its path typed, then Open.</summary>
+    Public Function AnswerFile(ByVal ffn As String) As Session
+        Return Answer(Function(f As Form)
+                          Dim all = AllControls(f)
+                          ' the file-name box: it holds the name the program preset, not the filter or folder
+                          all.OfType(Of ComboBox).First(Function(c) c.Text Like "*.*" AndAlso Not c.Text.Contains("(")).Text = ffn
+                          all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+                          Return True
+                      End Function)
+    End Function
+
+    Private Shared Function AllControls(ByVal c As Control) As List(Of Control)
+        Dim l As New List(Of Control)
+        For Each child As Control In c.Controls
+            l.Add(child) : l.AddRange(AllControls(child))
+        Next
+        Return l
+    End Function
+
     Public ReadOnly Property Pending As Integer
         Get
             Return mAnswers.Count
