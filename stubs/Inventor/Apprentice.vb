@@ -216,11 +216,11 @@ Namespace Inventor
     End Class
 
     ''' <summary>A snapshot of the references, so deleting one while walking them is safe.</summary>
-    Public Class ReferencedFileDescriptors
+    Public Class DescriptorSnapshot(Of T)
         Implements IEnumerable
-        Private ReadOnly mItems As ReferencedFileDescriptor()
+        Private ReadOnly mItems As T()
 
-        Friend Sub New(ByVal items As List(Of ReferencedFileDescriptor))
+        Friend Sub New(ByVal items As List(Of T))
             mItems = items.ToArray
         End Sub
 
@@ -235,23 +235,20 @@ Namespace Inventor
         End Function
     End Class
 
+    Public Class ReferencedFileDescriptors
+        Inherits DescriptorSnapshot(Of ReferencedFileDescriptor)
+
+        Friend Sub New(ByVal items As List(Of ReferencedFileDescriptor))
+            MyBase.New(items)
+        End Sub
+    End Class
+
     Public Class ReferencedOLEFileDescriptors
-        Implements IEnumerable
-        Private ReadOnly mItems As ReferencedOLEFileDescriptor()
+        Inherits DescriptorSnapshot(Of ReferencedOLEFileDescriptor)
 
         Friend Sub New(ByVal items As List(Of ReferencedOLEFileDescriptor))
-            mItems = items.ToArray
+            MyBase.New(items)
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mItems.Length
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return mItems.GetEnumerator
-        End Function
     End Class
 
     ''' <summary>Set 3 holds the part number (item 2) and the designer (item 24).</summary>

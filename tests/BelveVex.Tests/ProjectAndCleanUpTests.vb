@@ -32,7 +32,7 @@ Public Class ProjectAndCleanUpTests
             Assert.Equal(before, File.ReadAllText(ipj))
 
             frm.btnTopDirL.PerformClick()
-            Session.SelectItem(frm.lvL, s.P("Library/Bolt.ipt").Replace("/Bolt.ipt", ""))
+            Session.SelectItem(frm.lvL, s.P("Library"))
             s.Answer(DialogResult.OK)
             frm.mnuCmdLibrPathUpdate.PerformClick()
             Assert.Equal("Не найден путь к файлу проекта", s.Seen.Last)
