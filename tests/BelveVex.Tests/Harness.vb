@@ -11,6 +11,8 @@ Public Class Session
     Public ReadOnly Seen As New List(Of String)
     Private ReadOnly mAnswers As New Queue(Of Func(Of Form, Boolean))
     Private WithEvents mTimer As New Timer With {.Interval = 50}
+    ''' <summary>A box already answered may still be open for a tick; it takes no second answer.</summary>
+    Private ReadOnly mAnswered As New HashSet(Of Form)
 
     Public Sub New()
         Root = Path.Combine(Path.GetTempPath(), "belvevex-" & Guid.NewGuid.ToString("N"))
@@ -97,7 +99,7 @@ Public Class Session
 
     Private Sub mTimer_Tick(sender As Object, e As EventArgs) Handles mTimer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
-            If Not f.Modal OrElse Not f.Visible Then Continue For
+            If Not f.Modal OrElse Not f.Visible OrElse Not mAnswered.Add(f) Then Continue For
             Seen.Add(BoxText(f))
             If mAnswers.Count = 0 Then
                 f.DialogResult = DialogResult.Cancel ' an unexpected box: recorded and dismissed
@@ -182,6 +184,8 @@ Public Class Session
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
             f.Dispose()
         Next
+        ' Closing frmMain calls Application.Exit; its messages are handled here, not in the next test.
+        Pump(300)
         Try : Directory.Delete(Root, True) : Catch : End Try
     End Sub
 End Class
