@@ -93,8 +93,9 @@ Public Class frmFind
         ' When the box is checked, the main window already shows the selection, so it is not sent
         ' again.
         If Not chkFileShowOnPanel.Checked Then GoToFile()
-        ' Hide keeps the form and its results list instead of closing it.
-        Me.Hide()
+        ' Closing a form shown with ShowDialog only hides it, so its results list is kept; under
+        ' Mono Hide would leave the main window disabled.
+        Me.Close()
         frmMain.Select()
     End Sub
 

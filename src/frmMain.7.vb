@@ -420,7 +420,9 @@ TheExit:
         If lvi Then Call FileWriteProjectsPathTXT()
     End Sub
     Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
-        System.Windows.Forms.Application.Exit()
+        ' Closing the main form ends the program in frmMain_FormClosed, which logs the end of the
+        ' session; Mono's Application.Exit disposes the forms without raising FormClosed.
+        Me.Close()
     End Sub
 #End Region
 #Region "Меню Выделить"

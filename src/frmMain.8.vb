@@ -244,17 +244,17 @@ Partial Public Class frmMain
                     ' Process.Start.
                     sFile_doc = """" & sFile_doc & """"
                 End If
-                Process.Start(sFile_doc)
+                ShellOpen(sFile_doc)
             ElseIf FileExists(sFile_docx, False) Then
                 If sFile_docx.IndexOf(" ") > 0 Then
                     sFile_docx = """" & sFile_docx & """"
                 End If
-                Process.Start(sFile_docx)
+                ShellOpen(sFile_docx)
             ElseIf FileExists(sFile_pdf, False) Then
                 If sFile_pdf.IndexOf(" ") > 0 Then
                     sFile_pdf = """" & sFile_pdf & """"
                 End If
-                Process.Start(sFile_pdf)
+                ShellOpen(sFile_pdf)
             Else
                 MessExcl("Руководство пользователя не найдено", MessageBoxButtons.OK)
             End If

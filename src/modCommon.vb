@@ -171,10 +171,20 @@ Module modCommon
 
         Try
             ' Any failure to start is reported as False.
-            Return System.Diagnostics.Process.Start(ptExpl) IsNot Nothing
+            Return ShellOpen(ptExpl) IsNot Nothing
         Catch ex As Exception
         End Try
         Return False
+    End Function
+
+    ''' <summary>
+    ''' Hands a file or folder to the system to open. Mono's shell execute opens no document or
+    ''' folder on Linux, so there the path goes to xdg-open.
+    ''' </summary>
+    Public Function ShellOpen(ByVal pt As String) As Process
+        If Environment.OSVersion.Platform <> PlatformID.Unix Then Return Process.Start(pt)
+        If Not pt.StartsWith("""") Then pt = """" & pt & """"
+        Return Process.Start("xdg-open", pt)
     End Function
 
     Public Sub ProcessStart(ByVal pt As String)
@@ -184,7 +194,7 @@ Module modCommon
             ' Waits at most one second, so the wait cursor is shown only briefly. Process.Start
             ' can return Nothing, and the resulting exception is swallowed so the cursor is still
             ' restored.
-            System.Diagnostics.Process.Start(pt).WaitForExit(1000)
+            ShellOpen(pt).WaitForExit(1000)
         Catch ex As Exception
         End Try
         frmMain.Cursor = Cursors.Default
