@@ -285,7 +285,7 @@ Partial Public Class frmMain
         '
         Me.mnuFileOpenFold.Image = CType(resources.GetObject("mnuFileOpenFold.Image"), System.Drawing.Image)
         Me.mnuFileOpenFold.Name = "mnuFileOpenFold"
-        Me.mnuFileOpenFold.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.E), System.Windows.Forms.Keys)
+        Me.mnuFileOpenFold.ShortcutKeyDisplayString = "Ctrl+E"
         Me.mnuFileOpenFold.Size = New System.Drawing.Size(345, 22)
         Me.mnuFileOpenFold.Text = "Открыть папку в Проводнике"
         '
@@ -1006,7 +1006,7 @@ Partial Public Class frmMain
         '
         Me.popupFileOpenFold.Image = CType(resources.GetObject("popupFileOpenFold.Image"), System.Drawing.Image)
         Me.popupFileOpenFold.Name = "popupFileOpenFold"
-        Me.popupFileOpenFold.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.E), System.Windows.Forms.Keys)
+        Me.popupFileOpenFold.ShortcutKeyDisplayString = "Ctrl+E"
         Me.popupFileOpenFold.Size = New System.Drawing.Size(345, 22)
         Me.popupFileOpenFold.Text = "Открыть папку в Проводнике"
         '

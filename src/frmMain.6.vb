@@ -434,8 +434,8 @@ Partial Public Class frmMain
         Catch ex As Exception
         End Try
 
-        lvCons.Items(0).Text = "Найдено файлов Autodesk Inventor — " & (iIamNetib - 1).ToString
-        lvRefs.Items(0).Text = "Найдено файлов Autodesk Inventor — " & (iIamNetib - 1).ToString
+        lvCons.Items(0).Text = "Найдено файлов Autodesk Inventor — " & (iIamNetib + 1).ToString
+        lvRefs.Items(0).Text = "Найдено файлов Autodesk Inventor — " & (iIamNetib + 1).ToString
         Me.Refresh()
         ' ==================================================
 

@@ -311,7 +311,7 @@ TheExit:
                 Case extension Like "*.[iI][aA][mM]"
                     .Filter = FILTER_IAM
             End Select
-            If .ShowDialog() <> Windows.Forms.DialogResult.OK Then GoTo TheExit
+            If FocusKept(Function() .ShowDialog()) <> Windows.Forms.DialogResult.OK Then GoTo TheExit
         End With
         FileNameNew = ofdFile.FileName
         Me.Cursor = Cursors.WaitCursor
@@ -598,7 +598,7 @@ TheExit:
     End Sub
     Private Sub mnuCmdFindFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCmdFindFiles.Click
         If MyBaseLoad() Then Exit Sub
-        frmFind.ShowDialog()
+        FocusKept(Function() frmFind.ShowDialog())
     End Sub
 #End Region
 #Region "Меню Справка"

@@ -273,9 +273,9 @@ Partial Public Class frmMain
 
         messAbout &= vbCrLf & _
                     My.Application.Info.Copyright
-        MessageBox.Show(messAbout, _
+        FocusKept(Function() MessageBox.Show(messAbout, _
                         "О программе", _
-                        MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        MessageBoxButtons.OK, MessageBoxIcon.Information))
     End Sub
     Private Sub tsbReplaceCheck_Click( _
             ByVal sender As System.Object, ByVal e As System.EventArgs) _

@@ -66,7 +66,7 @@ Partial Public Class frmMain
 		lvPanel.HideSelection = False
 		lblPanel.BackColor = Color.FromName(COLOR_LABEL_INACTIVE)
 	End Sub
-	Private Function ActivePanel() As ListView
+	Friend Function ActivePanel() As ListView
 		Dim bHideSelectFalse As Boolean = False
 		' The active panel is the one whose HideSelection is True, because PanelLostFocus sets it
 		' to False. If neither is True, Nothing is returned.
@@ -128,6 +128,11 @@ Partial Public Class frmMain
 		popupFileRefReplace.Visible = False
 		mnuFileRefOLERemove.Visible = False
 		popupFileRefOLERemove.Visible = False
+		' Mono runs the shortcut of a hidden item too: Ctrl+R goes only to the one shown.
+		mnuFileRefReplace.Enabled = False
+		popupFileRefReplace.Enabled = False
+		mnuFileRefOLERemove.Enabled = False
+		popupFileRefOLERemove.Enabled = False
 		lblFileRename.Enabled = False
 		lblFileCopy.Enabled = False
 		lblFileMove.Enabled = False
@@ -212,10 +217,9 @@ Partial Public Class frmMain
 		bFileRenameEnabled = bHardDisabled And (bFileOrContainer Or sIsUsed.Equals(IS_USED)) And mbFindWasExec And Not gbReadOnly And iCntSel = 1
 		bFileCopyEnabled = bHardDisabled And bFileOrContainer And mbFindWasExec And Not gbReadOnly And iCntSel = 1
 		bFileMoveEnabled = bHardDisabled And bFileOrContainer And mbFindWasExec And Not gbReadOnly And iCntSel = 1
-		bFileMakeDirEnabled = bHardDisabled
-		' And binds tighter than Or, so an empty directory below the first row enables Delete
-		' regardless of panel, read-only mode or selection count.
-		bFileDeleteEnabled = bHardDisabled And bFileSubMenusEnabled And bContainerOnly And mbFindWasExec And Not gbReadOnly And iCntSel = 1 Or bDirIsEmpty
+		bFileMakeDirEnabled = bHardDisabled And Not gbReadOnly
+		' An empty directory below the first row can be deleted before the search too.
+		bFileDeleteEnabled = bHardDisabled And (bFileSubMenusEnabled And bContainerOnly And mbFindWasExec Or bDirIsEmpty) And Not gbReadOnly And iCntSel = 1
 
 		' For a folder the path tag is cleared, so Open, Show and Copy Path carry an empty tag.
 		If Not bFileExists And bDirExists Then sPath = ""
@@ -287,9 +291,13 @@ Partial Public Class frmMain
 
 			mnuFileRefReplace.Visible = bListViewRefer And mbFindWasExec And Not gbReadOnly
 			popupFileRefReplace.Visible = bListViewRefer And mbFindWasExec And Not gbReadOnly
+			mnuFileRefReplace.Enabled = bListViewRefer And mbFindWasExec And Not gbReadOnly
+			popupFileRefReplace.Enabled = bListViewRefer And mbFindWasExec And Not gbReadOnly
 		Else
 			mnuFileRefOLERemove.Visible = bListViewRefer And mbFindWasExec And Not gbReadOnly
 			popupFileRefOLERemove.Visible = bListViewRefer And mbFindWasExec And Not gbReadOnly
+			mnuFileRefOLERemove.Enabled = bListViewRefer And mbFindWasExec And Not gbReadOnly
+			popupFileRefOLERemove.Enabled = bListViewRefer And mbFindWasExec And Not gbReadOnly
 		End If
 		mnuFileSepaRef.Visible = bListViewRefer
 		popupFileSepaRef.Visible = bListViewRefer

@@ -314,6 +314,8 @@ Module modCommon
         For Each lv As ListView In {frmMain.lvL, frmMain.lvR, frmMain.lvCons, frmMain.lvRefs}
             If lv.Focused Then lvHad = lv
         Next
+        ' Where no list had it (a command right after the start, a check box), the active panel gets it.
+        If lvHad Is Nothing AndAlso frmMain.ContainsFocus Then lvHad = frmMain.ActivePanel()
         FocusKept = show()
         If lvHad IsNot Nothing AndAlso Not lvHad.Focused Then lvHad.Focus()
     End Function

@@ -596,7 +596,7 @@ CloseDocument:
         Array.Sort(arrRefs, StringComparer.CurrentCultureIgnoreCase)
       End If
 
-      gArrFilesListNew(3) = FOUND_FILES & (iLast - 1).ToString
+      gArrFilesListNew(3) = FOUND_FILES & (iLast + 1).ToString
       frmMain.Text = gsAppTitle
 
       Try

@@ -36,8 +36,17 @@ Public Class BrowseSearchListTests
             s.WriteDoc("Project1/Parts/Part2.ipt", "Version 19", "PartNumber P-003", "Designer Ivanov")
             File.SetLastWriteTime(s.P("Project1/Parts/Part2.ipt"), Date.Now.AddMinutes(1))
             frm.mnuWriteOpenFileNames.Checked = True
-            s.Answer(DialogResult.OK) ' the report of unreadable files
+            Dim sCount As String = ""
+            s.Answer(Function(f As Form) ' the report of unreadable files
+                         sCount = frm.lvCons.Items(0).Text
+                         f.DialogResult = DialogResult.OK
+                         Return True
+                     End Function)
+            Assert.False(frm.lvL.Focused Or frm.lvR.Focused)
             frm.mnuCmdFindRefs.PerformClick()
+            Assert.Equal("Найдено файлов Autodesk Inventor — 7", sCount)
+            Assert.Contains("Найдено файлов    7", File.ReadAllLines(sCache))
+            Assert.True(frm.lvL.Focused) ' the active panel takes the keys after the box
             Dim opened = File.ReadAllText(FullPathOpenedFilesLog())
             Assert.Contains("/Project1/Parts/Part2.ipt", opened)
             Assert.DoesNotContain("Part1.ipt", opened)

@@ -153,6 +153,14 @@ Public Class Session
         Pump(100)
     End Sub
 
+    ''' <summary>Presses a shortcut key in a control, as the keyboard does.</summary>
+    Public Shared Sub Shortcut(ByVal c As Control, ByVal keyData As Keys)
+        Dim m As Message = Message.Create(c.Handle, &H100, New IntPtr(keyData And Keys.KeyCode), IntPtr.Zero)
+        c.GetType.GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(c, {m, keyData})
+        Pump(100)
+    End Sub
+
     ''' <summary>Starts in edit mode and answers the search report.</summary>
     Public Function StartEditing() As frmMain
         Answer(DialogResult.Yes).Answer(DialogResult.OK)

@@ -17,7 +17,7 @@ Public Class PartNumberAndReferenceTests
 
             Session.SelectItem(frm.lvL, s.P("Project1/Part1.ipt"))
             s.Answer(DialogResult.OK, "Shaft 10""")
-            frm.mnuFileEditPnum.PerformClick()
+            Session.Shortcut(frm.lvL, Keys.Control Or Keys.E) ' not Открыть папку, which shares the key
             Assert.Equal("Shaft 10""", PnOnDisk(s.P("Project1/Part1.ipt")))
             Assert.Equal("•Shaft 10""", frm.lvL.Items(s.P("Project1/Part1.ipt")).SubItems(4).Text)
 
@@ -43,12 +43,17 @@ Public Class PartNumberAndReferenceTests
             Session.SelectItem(frm.lvRefs, s.P("Project1/Part1.ipt"))
             Assert.True(frm.mnuFileRefReplace.Available)
             s.AnswerFile(s.P("Project1/Part3.ipt"))
-            frm.mnuFileRefReplace.PerformClick()
+            Session.Shortcut(frm.lvRefs, Keys.Control Or Keys.R)
+            Assert.True(frm.lvRefs.Focused) ' kept after the file dialog
             Dim refs = Session.RefsOnDisk(s.P("Project1/Assembly1.iam"))
             Assert.Contains(s.P("Project1/Part3.ipt"), refs)
             Assert.DoesNotContain(s.P("Project1/Part1.ipt"), refs)
             Assert.Contains(s.P("Project1/Part3.ipt"), Session.Names(frm.lvRefs))
             Assert.Equal("Применен", frm.lvL.Items(s.P("Project1/Part3.ipt")).SubItems(5).Text)
+            Dim iSeen As Integer = s.Seen.Count
+            Session.SelectItem(frm.lvL, s.P("Project1/Plate.ipt"))
+            Session.Shortcut(frm.lvL, Keys.Control Or Keys.R) ' no reference command in a panel
+            Assert.Equal(iSeen, s.Seen.Count)
         End Using
     End Sub
 
@@ -76,7 +81,7 @@ Public Class PartNumberAndReferenceTests
             Session.SelectItem(frm.lvL, s.P("Project1/Plate.ipt"))
             Session.SelectItem(frm.lvRefs, s.P("Project1/Docs/spec.txt"))
             Assert.True(frm.mnuFileRefOLERemove.Available)
-            frm.mnuFileRefOLERemove.PerformClick()
+            Session.Shortcut(frm.lvRefs, Keys.Control Or Keys.R)
             Assert.Empty(Session.RefsOnDisk(s.P("Project1/Plate.ipt")))
             Assert.Null(frm.lvRefs.Items(s.P("Project1/Docs/spec.txt")))
         End Using

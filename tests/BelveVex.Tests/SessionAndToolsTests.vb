@@ -25,6 +25,7 @@ Public Class SessionAndToolsTests
     Public Sub SecondCopy_GoesOnReadOnly_OnYes_AndEverySessionIsLogged()
         Using s As New Session
             WriteOtherUsersOpenSession()
+            Directory.CreateDirectory(s.P("Project1/Empty"))
             s.Answer(DialogResult.Yes).Answer(DialogResult.OK)
             Dim frm = s.Start()
             Assert.Contains("Программа уже запущена пользователем petrov", s.Seen(0))
@@ -34,6 +35,9 @@ Public Class SessionAndToolsTests
             Assert.False(frm.mnuFileRename.Enabled)
             Assert.False(frm.mnuFileDelete.Enabled)
             Assert.True(frm.mnuFileOpen.Enabled)
+            Session.SelectItem(frm.lvL, s.P("Project1/Empty"))
+            Assert.False(frm.mnuFileMakeDir.Enabled)
+            Assert.False(frm.mnuFileDelete.Enabled)
             frm.mnuFileExit.PerformClick() ' Выход
             Session.Pump()
             Dim lines = File.ReadAllLines(UserLog).Where(Function(l) l.Length > 0).ToArray
@@ -88,6 +92,7 @@ Public Class SessionAndToolsTests
             Assert.NotNull(image)
             Assert.Equal(s.P("Project1"), frm.lvL.Items(0).Name)
             Assert.True(frm.lvL.Items(s.P("Project1/Assembly1.iam")).Selected)
+            Assert.True(frm.lvL.Focused)
         End Using
     End Sub
 
@@ -177,8 +182,10 @@ Public Class SessionAndToolsTests
             s.Answer(DialogResult.OK).Answer(DialogResult.OK)
             frm.mnuHelpManual.PerformClick()
             Assert.Equal("Руководство пользователя не найдено", s.Seen(2))
+            Session.SelectItem(frm.lvR, s.P("Project1"))
             frm.mnuHelpAbout.PerformClick()
             Assert.Contains("Версия файла 1.0.0.0", s.Seen(3))
+            Assert.True(frm.lvR.Focused)
             Dim sPath = Environment.GetEnvironmentVariable("PATH")
             Dim manual = Path.Combine(Application.StartupPath, "Брагин Коммандер 1.00.pdf")
             Try
