@@ -600,7 +600,7 @@ Partial Public Class frmMain
                 EqualItemsUpdate(lvCons, ffnContTemp, ICON_SCAN, System.Drawing.Color.Green, relOldPath)
                 If Not ReplaceIsPossible(ffnContTemp) Then
                     EqualItemsUpdate(lvCons, ffnContTemp, currentCont & SUFF_NOREP, System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.WindowText), relOldPath)
-                    GoTo next_refs
+                    Exit For
                 End If
             End If
 

@@ -206,6 +206,9 @@ Partial Public Class frmMain
         ' Считываем массивы папок и файлов с полными путями
         mArrFolds = Directory.GetDirectories(sDir)
         mArrFiles = Directory.GetFiles(sDir)
+        ' Windows gives them sorted by name, case ignored; Linux in no order.
+        Array.Sort(mArrFolds, StringComparer.OrdinalIgnoreCase)
+        Array.Sort(mArrFiles, StringComparer.OrdinalIgnoreCase)
         ' GetUpperBound of an empty array is -1. The Select below relies on this to tell which of
         ' the two lists has entries.
         maxFolders = mArrFolds.GetUpperBound(0)

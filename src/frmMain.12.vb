@@ -132,7 +132,7 @@ Partial Public Class frmMain
             If newName.Length = 0 Then Return ""
             If EntryNameIsValid(newName) Then Exit While
             If MessQues(INVALID_ENTRY_NAME, MessageBoxButtons.RetryCancel) = DialogResult.Cancel _
-                Then Return oldName
+                Then Return ""
             ' On Retry the rejected name is offered again as the default text to edit.
             oldName = newName
         End While

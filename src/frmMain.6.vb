@@ -203,6 +203,7 @@ Partial Public Class frmMain
         ' ==================================================
 
         If Not mbStartInCenter Then
+            Me.StartPosition = FormStartPosition.Manual
             Select Case msWinLocSize
                 Case FormWindowState.Minimized.ToString
                     Me.WindowState = FormWindowState.Minimized

@@ -442,7 +442,7 @@ TheExit:
         If (FocListView Is lvL) Or (FocListView Is lvR) Then
             Dim ExFrom As ListViewItem, TypeFile As String
             For Each ExFrom In FocListView.Items
-                TypeFile = ExFrom.SubItems(1).Text
+                TypeFile = ExFrom.SubItems(1).Text.ToLower()
                 If TypeFile = ICON_IAM Then
                     ExFrom.Selected = bAssm
                 ElseIf TypeFile = ICON_IPT Then

@@ -221,7 +221,7 @@ Partial Public Class frmMain
 		' An empty directory below the first row can be deleted before the search too.
 		bFileDeleteEnabled = bHardDisabled And (bFileSubMenusEnabled And bContainerOnly And mbFindWasExec Or bDirIsEmpty) And Not gbReadOnly And iCntSel = 1
 
-		' For a folder the path tag is cleared, so Open, Show and Copy Path carry an empty tag.
+		' For a folder the path tag is cleared, so Open and Show carry an empty tag.
 		If Not bFileExists And bDirExists Then sPath = ""
 		If Not bFileOpenUsEnabled Then sCutFilePath = ""
 
@@ -231,8 +231,8 @@ Partial Public Class frmMain
 		popupFileOpen.Tag = sPath
 		mnuFileOpenFold.Enabled = bFileExists Or bDirExists
 		popupFileOpenFold.Enabled = bFileExists Or bDirExists
-		mnuFileOpenFold.Tag = sPath
-		popupFileOpenFold.Tag = sPath
+		mnuFileOpenFold.Tag = lvitem.Name
+		popupFileOpenFold.Tag = lvitem.Name
 		mnuFileOpenUsing.Enabled = bFileOpenUsEnabled
 		popupFileOpenUsing.Enabled = bFileOpenUsEnabled
 		mnuFileOpenUsing.Tag = sCutFilePath
@@ -272,8 +272,8 @@ Partial Public Class frmMain
 		lblFileDelete.Enabled = bFileDeleteEnabled
 		mnuFileCopyPath.Enabled = True
 		popupFileCopyPath.Enabled = True
-		mnuFileCopyPath.Tag = sPath
-		popupFileCopyPath.Tag = sPath
+		mnuFileCopyPath.Tag = lvitem.Name
+		popupFileCopyPath.Tag = lvitem.Name
 
 		If bFileSubMenusEnabled Then
 			Dim bPnumChanged As Boolean

@@ -1703,7 +1703,8 @@ CloseDocument:
                           "файл """ & IO.Path.GetFileName(ffn) & """ ?", _
                   MessageBoxButtons.YesNo) = DialogResult.No Then Return False
 
-      If gbSendToRecycleBin Then
+      ' Mono has no recycle bin (its DeleteFile to the bin throws): there the file is deleted for good.
+      If gbSendToRecycleBin AndAlso Environment.OSVersion.Platform <> PlatformID.Unix Then
         ' Удаляем с отправкой в корзину.
         My.Computer.FileSystem.DeleteFile(ffn, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
       Else

@@ -2,7 +2,8 @@
 ' writes stand-in documents, UTF-8 text files with one entry a line:
 '   Version 19 / PartNumber A-100 / Designer Petrov / Ref Sub/Part1.ipt /
 '   SuppressedRef Sub/Part2.ipt / OLE Docs/spec.txt
-' Reference paths are relative to the document's folder or absolute.
+' Reference paths are relative to the document's folder or absolute; a relative one not found
+' there is looked up from the project's workspace, the folder of the nearest .ipj above it.
 Namespace Inventor
 
     Public Class ApprenticeServerComponent
@@ -130,9 +131,23 @@ Namespace Inventor
             mOles.Remove(ole)
         End Sub
 
-        ''' <summary>A relative path is taken from the document's folder.</summary>
+        ''' <summary>
+        ''' A relative path is taken from the document's folder; where no file is there, from the
+        ''' folder of the nearest .ipj above it, so a container moved within its project keeps
+        ''' its references.
+        ''' </summary>
         Friend Function Resolve(ByVal sStored As String) As String
-            Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(FullFileName), sStored))
+            Dim sDir As String = Path.GetDirectoryName(FullFileName)
+            Dim ffn As String = Path.GetFullPath(Path.Combine(sDir, sStored))
+            If File.Exists(ffn) OrElse Path.IsPathRooted(sStored) Then Return ffn
+            While sDir IsNot Nothing
+                If Directory.GetFiles(sDir, "*.ipj").Length > 0 Then
+                    Dim ffnWorkspace As String = Path.GetFullPath(Path.Combine(sDir, sStored))
+                    Return If(File.Exists(ffnWorkspace), ffnWorkspace, ffn)
+                End If
+                sDir = Path.GetDirectoryName(sDir)
+            End While
+            Return ffn
         End Function
 
         Friend Sub WriteTo(ByVal ffn As String)

@@ -7,6 +7,9 @@ Public Class BrowseSearchListTests
             Session.SelectItem(frm.lvL, s.P("Project1"))
             Session.PressKey(frm.lvL, Chr(13))
             Assert.Equal(s.P("Project1"), frm.lvL.Items(0).Name)
+            Assert.Equal({"..", "Docs", "OldVersions", "Parts", "Assembly1.iam", "Assembly1.idw", "Broken.ipt", "lockfile.lck",
+                          "Part1.ipt", "Part1.newVer.ipt", "Plate.ipt", "Project1.ipj"},
+                         frm.lvL.Items.Cast(Of ListViewItem).Select(Function(i) If(i.Index = 0, "..", Path.GetFileName(i.Name))))
             Assert.Equal("Project1", frm.cbPjL.Text)
             Session.SelectItem(frm.lvL, s.P("Project1/Parts"))
             Session.PressKey(frm.lvL, Chr(13))

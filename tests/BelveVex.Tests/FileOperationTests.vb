@@ -27,14 +27,20 @@ Public Class FileOperationTests
             s.WriteDoc("Project1/Zeta.iam", "Version 18", "PartNumber Zeta", "Designer X", "Ref Part1.ipt")
             Dim asmBefore = File.ReadAllText(s.P("Project1/Assembly1.iam"))
             Dim frm = InProject1(s)
-            frm.mnuSettsCheckBeforeReplace.Checked = False
-            Session.SelectItem(frm.lvL, s.P("Project1/Part1.ipt"))
-            s.Answer(DialogResult.OK, "Part1a").Answer(DialogResult.OK).Answer(DialogResult.OK)
-            frm.mnuFileRename.PerformClick()
-            Assert.Contains("Текущая версия Autodesk Inventor не соответствует", s.Seen(s.Seen.Count - 2))
-            Assert.True(File.Exists(s.P("Project1/Part1.ipt")))
-            Assert.False(File.Exists(s.P("Project1/Part1a.ipt")))
-            Assert.Equal(asmBefore, File.ReadAllText(s.P("Project1/Assembly1.iam")))
+            For Each bCheck In {True, False} ' refused by the trial save, then by the save itself
+                frm.mnuSettsCheckBeforeReplace.Checked = bCheck
+                Session.SelectItem(frm.lvL, s.P("Project1/Plate.ipt"))
+                Session.SelectItem(frm.lvL, s.P("Project1/Part1.ipt"))
+                Dim iSeen As Integer = s.Seen.Count
+                s.Answer(DialogResult.OK, "Part1a").Answer(DialogResult.OK)
+                If Not bCheck Then s.Answer(DialogResult.OK)
+                frm.mnuFileRename.PerformClick()
+                Assert.Equal(0, s.Pending)
+                Assert.Contains("Текущая версия Autodesk Inventor не соответствует", s.Seen(iSeen + 1))
+                Assert.True(File.Exists(s.P("Project1/Part1.ipt")))
+                Assert.False(File.Exists(s.P("Project1/Part1a.ipt")))
+                Assert.Equal(asmBefore, File.ReadAllText(s.P("Project1/Assembly1.iam")))
+            Next
         End Using
     End Sub
 
@@ -55,6 +61,12 @@ Public Class FileOperationTests
             frm.mnuFileMoveRequest.PerformClick()
             Assert.True(File.Exists(s.P("Project1/Parts/Main.iam")))
             Assert.Equal({s.P("Project1/Parts/Main.iam")}, Session.RefsOnDisk(s.P("Project1/Assembly1.idw")))
+            File.SetLastWriteTime(s.P("Project1/Parts/Main.iam"), Date.Now.AddMinutes(1))
+            s.Answer(DialogResult.OK) ' a new search reads Main.iam again, where it now lies
+            frm.mnuCmdFindRefs.PerformClick()
+            Session.SelectItem(frm.lvR, s.P("Project1/Parts/Main.iam"))
+            Dim refs = frm.lvRefs.Items.Cast(Of ListViewItem).Where(Function(i) i.ForeColor <> Color.Red).Select(Function(i) i.Name)
+            Assert.Equal({s.P("Library/Bolt.ipt"), s.P("Project1/Parts/Part1.ipt"), s.P("Project1/Parts/Part2.ipt")}, refs.OrderBy(Function(n) n))
         End Using
     End Sub
 
@@ -91,6 +103,7 @@ Public Class FileOperationTests
         Using s As New Session
             Directory.CreateDirectory(s.P("Project1/Empty"))
             Dim frm = InProject1(s)
+            frm.mnuSettsSendToRecycleBin.Checked = True ' Mono has none: deleted for good
             Session.SelectItem(frm.lvL, s.P("Project1/Part1.ipt"))
             Assert.False(frm.mnuFileDelete.Enabled) ' used by Assembly1.iam
             Session.SelectItem(frm.lvL, s.P("Project1/Plate.ipt"))
@@ -116,10 +129,11 @@ Public Class FileOperationTests
         Using s As New Session
             Dim frm = InProject1(s)
             Session.SelectItem(frm.lvL, s.P("Project1/Part1.ipt"))
-            s.Answer(DialogResult.OK, "bad:name").Answer(DialogResult.Cancel)
+            s.Answer(DialogResult.OK, "bad:name").Answer(DialogResult.Retry).Answer(DialogResult.OK, "bad:name").Answer(DialogResult.Cancel)
             frm.mnuFileRename.PerformClick()
             Assert.StartsWith("Недопустимое имя", s.Seen.Last)
             Assert.True(File.Exists(s.P("Project1/Part1.ipt")))
+            Assert.False(File.Exists(s.P("Project1/bad:name.ipt")))
             s.Answer(DialogResult.OK, "Plate").Answer(DialogResult.OK)
             frm.mnuFileRename.PerformClick()
             Assert.Contains("уже существует", s.Seen.Last)

@@ -117,14 +117,15 @@ Public Class SessionAndToolsTests
     <Fact>
     Public Sub Select_AllFiles_OrOneKind_InAPanel()
         Using s As New Session
+            s.WriteDoc("Project1/Washer.IPT", "Version 19", "PartNumber Washer", "Designer X")
             Dim frm = s.StartEditing()
             frm.cbPjL.SelectedItem = "Project1"
             Session.SelectItem(frm.lvL, s.P("Project1/Part1.ipt"))
             frm.mnuSelOnlyPart.PerformClick()
             Dim sel = Function() frm.lvL.SelectedItems.Cast(Of ListViewItem).Select(Function(i) Path.GetFileName(i.Name)).OrderBy(Function(n) n).ToArray
-            Assert.Equal({"Broken.ipt", "Part1.ipt", "Part1.newVer.ipt", "Plate.ipt"}, sel())
+            Assert.Equal({"Broken.ipt", "Part1.ipt", "Part1.newVer.ipt", "Plate.ipt", "Washer.IPT"}, sel())
             frm.mnuSelAllFiles.PerformClick()
-            Assert.Equal({"Assembly1.iam", "Assembly1.idw", "Broken.ipt", "Part1.ipt", "Part1.newVer.ipt", "Plate.ipt"}, sel())
+            Assert.Equal({"Assembly1.iam", "Assembly1.idw", "Broken.ipt", "Part1.ipt", "Part1.newVer.ipt", "Plate.ipt", "Washer.IPT"}, sel())
             frm.mnuSelAssmPart.PerformClick()
             Assert.DoesNotContain("Assembly1.idw", sel())
             Assert.Contains("Assembly1.iam", sel())
@@ -139,6 +140,10 @@ Public Class SessionAndToolsTests
             Try
                 Dim frm = s.StartEditing()
                 frm.cbPjL.SelectedItem = "Project1"
+                Session.SelectItem(frm.lvL, s.P("Project1/Parts"))
+                frm.mnuFileOpenFold.PerformClick() ' a folder opens itself
+                frm.mnuFileCopyPath.PerformClick()
+                Assert.Equal(s.P("Project1/Parts"), Clipboard.GetText())
                 Session.SelectItem(frm.lvL, s.P("Project1/Assembly1.iam"))
                 frm.mnuFileOpen.PerformClick()
                 frm.mnuFileOpenFold.PerformClick()
@@ -147,7 +152,7 @@ Public Class SessionAndToolsTests
                 Session.SelectItem(frm.lvRefs, s.P("Project1/Parts/Part2.ipt"))
                 frm.mnuFileShow.PerformClick() ' show the referenced file on its panel
                 Session.Pump(500)
-                Assert.Equal({s.P("Project1/Assembly1.iam"), s.P("Project1")}, File.ReadAllLines(got))
+                Assert.Equal({s.P("Project1/Parts"), s.P("Project1/Assembly1.iam"), s.P("Project1")}, File.ReadAllLines(got))
                 Assert.True(frm.lvL.Items.ContainsKey(s.P("Project1/Parts/Part2.ipt")) OrElse frm.lvR.Items.ContainsKey(s.P("Project1/Parts/Part2.ipt")))
             Finally
                 Environment.SetEnvironmentVariable("PATH", sPath)
@@ -164,6 +169,8 @@ Public Class SessionAndToolsTests
             Session.PressKey(frm.lvL, Chr(13))
             frm.mnuSettsAutoFind.Checked = False
             frm.mnuSettsRequestToWorkingMode.Checked = False
+            frm.mnuSettsStartInCenter.PerformClick() ' off: the window opens where it was closed
+            frm.Location = New Point(60, 40)
             frm.mnuFileExit.PerformClick()
             Session.Pump()
             gbAppExit = False ' a new start is a new process
@@ -172,6 +179,7 @@ Public Class SessionAndToolsTests
             Assert.Contains("отключен в настройках", s.Seen.Last)
             Assert.Equal(s.P("Project1/Parts"), frm.lvL.Items(0).Name) ' the last folders
             Assert.False(frm.mnuSettsAutoFind.Checked)
+            Assert.Equal(New Point(60, 40), frm.Location)
         End Using
     End Sub
 
