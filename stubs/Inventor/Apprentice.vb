@@ -139,7 +139,7 @@ Namespace Inventor
         Friend Function Resolve(ByVal sStored As String) As String
             Dim sDir As String = Path.GetDirectoryName(FullFileName)
             Dim ffn As String = Path.GetFullPath(Path.Combine(sDir, sStored))
-            If File.Exists(ffn) OrElse Path.IsPathRooted(sStored) Then Return ffn
+            If File.Exists(ffn) Then Return ffn
             While sDir IsNot Nothing
                 If Directory.GetFiles(sDir, "*.ipj").Length > 0 Then
                     Dim ffnWorkspace As String = Path.GetFullPath(Path.Combine(sDir, sStored))
