@@ -18,6 +18,13 @@ Public Class frmFind
     End Sub
 
     '-------------------------------------------------------------------------------
+    Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
+        ' Mono gives no shortcut key to an item of a hidden menu strip, so Ctrl+Right is handed to mnuGoToFile here.
+        If keyData = mnuGoToFile.ShortcutKeys Then mnuGoToFile.PerformClick() : Return True
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
+
+    '-------------------------------------------------------------------------------
     Private Sub btnFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFind.Click
         lvFiles.Items.Clear()
         lblResult.Text = FIND_RESULTS

@@ -75,6 +75,7 @@ Public Class SessionAndToolsTests
             Dim found As New List(Of String), image As Image = Nothing, none As String = ""
             s.Answer(Function(f As Form)
                          Dim ff = DirectCast(f, frmFind)
+                         Session.Shortcut(ff.lvFiles, Keys.Control Or Keys.Right) ' nothing found yet: stays open
                          ff.cbFindMask.Text = "*.dwg"
                          ff.btnFind.PerformClick()
                          none = ff.lvFiles.Items(0).Text
@@ -83,12 +84,14 @@ Public Class SessionAndToolsTests
                          found.AddRange(Session.Names(ff.lvFiles))
                          found.Add(ff.lblResult.Text)
                          image = ff.picImage.Image
-                         ff.btnGoToFile.PerformClick()
+                         Session.Shortcut(ff.lvFiles, Keys.Control Or Keys.Right) ' the button's key
+                         found.Add(ff.Visible.ToString)
+                         If ff.Visible Then ff.Close() ' so that a failure ends the dialog
                          Return True
                      End Function)
             frm.mnuCmdFindFiles.PerformClick() ' Alt+F
             Assert.Equal("Файлы Autodesk Inventor не найдены", none)
-            Assert.Equal({s.P("Project1/Assembly1.iam"), "Результаты поиска  1"}, found)
+            Assert.Equal({s.P("Project1/Assembly1.iam"), "Результаты поиска  1", "False"}, found)
             Assert.NotNull(image)
             Assert.Equal(s.P("Project1"), frm.lvL.Items(0).Name)
             Assert.True(frm.lvL.Items(s.P("Project1/Assembly1.iam")).Selected)
