@@ -28,6 +28,7 @@ Public Class frmFind
     Private Sub btnFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFind.Click
         lvFiles.Items.Clear()
         lblResult.Text = FIND_RESULTS
+        If picImage.Image IsNot Nothing Then picImage.Image.Dispose()
         picImage.Image = Nothing
         Me.Cursor = Cursors.WaitCursor
         Me.Refresh()
@@ -64,7 +65,9 @@ Public Class frmFind
     '-------------------------------------------------------------------------------
     Private Sub lvFiles_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lvFiles.ItemSelectionChanged
         Me.Refresh()
+        If picImage.Image IsNot Nothing Then picImage.Image.Dispose()
         picImage.Image = Nothing
+        If Not e.IsSelected Then Exit Sub ' the row left behind shows nothing
         Dim ThisFile As String = e.Item.Name
         If Not modWorkWithFiles.FileExists(ThisFile, False) Then Exit Sub
         ' Errors are ignored: if no thumbnail can be read, the picture stays empty and the

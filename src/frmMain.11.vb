@@ -476,9 +476,9 @@ Partial Public Class frmMain
         For Each lvi In lv.Items
             Select Case True
                 Case lvi.Text.Equals(DIR_UP) 'Папка ".." не учитывается
-                ' Folders are told apart by an empty extension cell (sub-item 1). The ".." entry
+                ' Folders are told apart by FOLDER in the size cell (sub-item 2). The ".." entry
                 ' is excluded from both counts.
-                Case lvi.SubItems(1).Text.Length = 0  'это Папка
+                Case lvi.SubItems(2).Text.Equals(FOLDER)  'это Папка
                     iFo += 1
                     If lvi.Selected Then
                         iSFo += 1
@@ -662,7 +662,7 @@ Partial Public Class frmMain
 
                 sb.Length = 0
                 'Расширение файла - основа ключа иконки
-                Dim sExt As String = IO.Path.GetExtension(gConRef(iRelativeColumn, g)).Substring(1)
+                Dim sExt As String = IO.Path.GetExtension(gConRef(iRelativeColumn, g)).TrimStart("."c)
                 sb.Append(sExt)
 
                 If iRelativeColumn = 1 Then

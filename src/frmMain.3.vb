@@ -825,7 +825,7 @@ Partial Public Class frmMain
         Me.tlpFunkKeys.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 16.66667!))
         Me.tlpFunkKeys.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 2.0!))
         Me.tlpFunkKeys.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 16.66667!))
-        Me.tlpFunkKeys.Controls.Add(Me.lblSepa1, 0, 0)
+        Me.tlpFunkKeys.Controls.Add(Me.lblSepa1, 1, 0)
         Me.tlpFunkKeys.Controls.Add(Me.lblSepa4, 7, 0)
         Me.tlpFunkKeys.Controls.Add(Me.lblFileCopy, 2, 0)
         Me.tlpFunkKeys.Controls.Add(Me.lblFileRename, 0, 0)

@@ -243,9 +243,11 @@ Partial Public Class frmMain
             lvitem.SubItems(5).Text = UsedOrUnused(lvitem.Name)
         Next lvitem
         Dim lvitem2 As ListViewItem
-        For Each lvitem2 In lvTo.Items
-            lvitem2.SubItems(5).Text = UsedOrUnused(lvitem2.Name)
-        Next lvitem2
+        If lvTo IsNot Nothing Then
+            For Each lvitem2 In lvTo.Items
+                lvitem2.SubItems(5).Text = UsedOrUnused(lvitem2.Name)
+            Next lvitem2
+        End If
 TheExit:
         Me.Cursor = Cursors.Default
         Call CheckBoxesConsRefsEnabled(True)
@@ -377,10 +379,10 @@ TheExit:
                     ' Selection after removal tries the same index, then the previous one;
                     ' failures are ignored.
                     Try
-                        LVFiles(iItemPos).Selected = True
+                        lvRefs.Items(iItemPos).Selected = True
                     Catch ex As Exception
                         Try
-                            LVFiles(iItemPos - 1).Selected = True
+                            lvRefs.Items(iItemPos - 1).Selected = True
                         Catch ex2 As Exception
                         End Try
                     End Try

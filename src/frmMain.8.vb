@@ -574,7 +574,7 @@ Partial Public Class frmMain
         With chk
             ' An unchecked box is shown bold and a checked one regular. A new Font is created on
             ' every change.
-            .Font = IIf(.Checked, _
+            .Font = If(.Checked, _
                            New Font(.Font, FontStyle.Regular), _
                            New Font(.Font, FontStyle.Bold))
         End With
@@ -620,7 +620,7 @@ Partial Public Class frmMain
                 chkFilesNoAI.CheckedChanged
         Dim chk As CheckBox = sender
         With chk
-            .Font = IIf(.Checked, _
+            .Font = If(.Checked, _
                            New Font(.Font, FontStyle.Regular), _
                            New Font(.Font, FontStyle.Bold))
         End With

@@ -68,8 +68,8 @@ Partial Public Class frmMain
 	End Sub
 	Friend Function ActivePanel() As ListView
 		Dim bHideSelectFalse As Boolean = False
-		' The active panel is the one whose HideSelection is True, because PanelLostFocus sets it
-		' to False. If neither is True, Nothing is returned.
+		' The active panel is the one whose HideSelection is False, because a panel's GotFocus sets
+		' the other's to True. If neither is False, Nothing is returned.
 		If bHideSelectFalse = lvL.HideSelection Then Return lvL
 		If bHideSelectFalse = lvR.HideSelection Then Return lvR
 		Return Nothing
@@ -282,7 +282,7 @@ Partial Public Class frmMain
 
 			mnuFileNameToPnum.Enabled = bFileExists And bPnumChanged And mbFindWasExec And Not gbReadOnly
 			popupFileNameToPnum.Enabled = bFileExists And bPnumChanged And mbFindWasExec And Not gbReadOnly
-			mnuFilePnumToName.Enabled = bFileExists And bHardDisabled And bPnumChanged And mbFindWasExec And Not gbReadOnly
+			mnuFilePnumToName.Enabled = bFileExists And bHardDisabled And bPnumChanged And sPnumOld.Length > 0 And mbFindWasExec And Not gbReadOnly
 			popupFilePnumToName.Enabled = bFileExists And bHardDisabled And bPnumChanged And sPnumOld.Length > 0 And mbFindWasExec And Not gbReadOnly
 			mnuFileEditPnum.Enabled = bFileExists And mbFindWasExec And Not gbReadOnly
 			popupFileEditPnum.Enabled = bFileExists And mbFindWasExec And Not gbReadOnly
@@ -360,6 +360,7 @@ Ending:
 				' The old image is cleared so a failed load shows nothing. A blue name means a
 				' thumbnail, green means an Apprentice render, and the default text color means
 				' neither loaded.
+				If frmImage.picImage.Image IsNot Nothing Then frmImage.picImage.Image.Dispose()
 				frmImage.picImage.Image = Nothing
 				Try
 					frmImage.picImage.Image = GetImageFromThumbnailView(sPath)

@@ -123,8 +123,10 @@ Module modCommon
         ' : icoIndex
         Public dwAttributes As Integer
         ' : SFGAO_ flags
+        <VBFixedString(260), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=260)>
         Public szDisplayName As String
         ' : display name (Or path)
+        <VBFixedString(80), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=80)>
         Public szTypeName As String
         ' : aname
     End Structure
@@ -252,6 +254,7 @@ Module modCommon
                 gArrFilesListNew(j) = NS
             Next
         End If
+        Return True
     End Function
 
     Public Sub MainStatus(sStatus As String)

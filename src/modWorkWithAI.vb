@@ -261,7 +261,7 @@ CloseContainer:
         Try
             Dim oApp As Application = CType(CreateObject(INV_APP), Application)
             If oApp Is Nothing Then MessExcl(AI_NO_ACCESS, vbOKOnly) : Exit Sub
-            If AppExit() Then Exit Sub
+            If AppExit() Then oApp.Quit() : Exit Sub
             Dim sFFN_IPJ As String = FullFileNameIPJ(ffn)
 
 
@@ -313,8 +313,9 @@ CloseContainer:
                                 oRF.Delete()
                             Case OLEDocumentTypeEnum.kOLEBitmapType 'The OLE Type is Bitmap.
                                 oRF.Delete()
+                            Case Else
+                                oRF.Delete()
                         End Select
-                        oRF.Delete()
                         ic += 1
                     Catch ex As Exception
                         MessExcl("В файле" & ControlChars.NewLine & ffnCont & ControlChars.NewLine & "ссылка на файл" _
@@ -400,8 +401,9 @@ CloseContainer:
         ' the file.
         If ffn Like "*.[iI][aApP][mMtT]" = False Then Return ""
         MainStatus(GET_PART_NUMBER_3P)
+        Dim oDoc As ApprenticeServerDocument = Nothing
         Try
-            Dim oDoc As ApprenticeServerDocument = ApprenticeDocOpen(ffn)
+            oDoc = ApprenticeDocOpen(ffn)
             If oDoc Is Nothing Then Exit Try
             If AppExit() Then Exit Try
             ' Property set 3, item 2 is also written by SetPartNumber; the two indexes must stay
@@ -421,6 +423,7 @@ CloseContainer:
         Catch ex As Exception
             MessExce("GetPartNumberFromFile", ex)
         End Try
+        If oDoc IsNot Nothing Then oDoc.Close()
         MainStatus("")
         Return ""
     End Function
@@ -485,6 +488,7 @@ CloseContainer:
             oD.Close() : oD = Nothing
             Return IPictureDispToImage(oPictureDisp)
         Catch ex As Exception
+            If oD IsNot Nothing Then oD.Close()
         End Try
         Return Nothing
     End Function

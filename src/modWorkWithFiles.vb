@@ -309,11 +309,11 @@ Module modWorkWithFiles
         gArrFilesListNew(iFilesListNewIndex) = DateSizePath(arrAiFiles(i))
 
         ' Устанавливаем процент выполнения.
-        iProc = CInt((i + 1) * 1000 / (iLast - 1))
+        iProc = CInt((i + 1) * 1000 / (iLast + 1))
 
-        ' The captions are refreshed only when the value is exactly one step above the last shown
-        ' value, so the form is not repainted on every file.
-        If iProc = iCon_gSn + 1 Then
+        ' The captions are refreshed only when the value has grown since the last shown value, so
+        ' the form is not repainted on every file.
+        If iProc > iCon_gSn Then
 
           Dim psProc As String = Format(iProc / 10, FORMAT_0_0) & S1_PROC_S1
           oUsingItem.Text = SEARCH_CONTAINERS & psProc
@@ -1894,6 +1894,7 @@ CloseDocument:
     iEndTime = SecondsNow()
 
     iSearchTime = iEndTime - iStartTime
+    If iSearchTime < 0 Then iSearchTime += 86400 ' the search went past midnight
     iMinutes = iSearchTime \ 60
     iHours = iMinutes \ 60
     iSeconds = iSearchTime - (iMinutes * 60)

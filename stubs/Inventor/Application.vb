@@ -9,6 +9,7 @@ Namespace Inventor
         ReadOnly Property CommandManager As CommandManager
         Property WindowState As WindowsSizeEnum
         Property Visible As Boolean
+        Sub Quit()
     End Interface
 
     Public Interface Documents

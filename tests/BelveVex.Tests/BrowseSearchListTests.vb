@@ -60,17 +60,29 @@ Public Class BrowseSearchListTests
     End Sub
 
     <Fact>
+    Public Sub Search_OfAProjectsFolderOfTwoFiles()
+        Using s As New Session
+            Directory.Delete(s.P("Project1"), True)
+            s.WriteDoc("Library/Nut.ipt", "Version 19", "PartNumber Nut", "Designer X")
+            s.Answer(DialogResult.Yes)
+            Dim frm = s.Start()
+            Assert.Equal(1, s.Seen.Count) ' the working mode, and no error
+            Assert.Contains("Найдено файлов    2", File.ReadAllLines(Path.Combine(Application.StartupPath, ProjectsPathTXT())))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Lists_ShowContainersAndReferences_WithTheirFilters()
         Using s As New Session
             s.WriteDoc("Project1/Frame.ipt", "Version 19", "PartNumber Frame", "Designer Petrov",
-                       "SuppressedRef Part1.ipt", "Ref Gone.ipt", "OLE Docs/spec.txt")
+                       "SuppressedRef Part1.ipt", "Ref Gone.ipt", "OLE Docs/spec.txt", "OLE Docs/README")
             Dim frm = s.StartEditing()
             frm.cbPjL.SelectedItem = "Project1"
             Session.SelectItem(frm.lvL, s.P("Project1/Frame.ipt"))
             Dim gone = frm.lvRefs.Items(s.P("Project1/Gone.ipt"))
             Assert.Equal(Color.Red, gone.ForeColor)
             Assert.Equal("iptbasesupp", frm.lvRefs.Items(s.P("Project1/Part1.ipt")).ImageKey)
-            Assert.Equal("Ссылки (3)", frm.lvRefs.Columns(0).Text)
+            Assert.Equal("Ссылки (4)", frm.lvRefs.Columns(0).Text) ' one without an extension
             frm.chkMissingRefs.Checked = False
             Assert.DoesNotContain(s.P("Project1/Gone.ipt"), Session.Names(frm.lvRefs))
             frm.chkFilesNoAI.Checked = False

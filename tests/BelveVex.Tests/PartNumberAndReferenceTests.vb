@@ -29,6 +29,8 @@ Public Class PartNumberAndReferenceTests
             Session.SelectItem(frm.lvL, s.P("Project1/Shaft 10''.ipt"))
             frm.mnuFileDeletePnum.PerformClick()
             Assert.Equal("", PnOnDisk(s.P("Project1/Shaft 10''.ipt")))
+            frm.mnuFile.ShowDropDown() : frm.mnuFile.HideDropDown()
+            Assert.False(frm.mnuFilePnumToName.Enabled) ' no part number to name the file by
             Assert.Contains("Удаление PN", File.ReadAllText(Path.Combine(Application.StartupPath, "LogFiles", Environment.UserName.ToLower & ".log")))
         End Using
     End Sub
