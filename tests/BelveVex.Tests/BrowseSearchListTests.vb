@@ -65,7 +65,7 @@ Public Class BrowseSearchListTests
             Directory.Delete(s.P("Project1"), True)
             s.WriteDoc("Library/Nut.ipt", "Version 19", "PartNumber Nut", "Designer X")
             s.Answer(DialogResult.Yes)
-            Dim frm = s.Start()
+            s.Start()
             Assert.Equal(1, s.Seen.Count) ' the working mode, and no error
             Assert.Contains("Найдено файлов    2", File.ReadAllLines(Path.Combine(Application.StartupPath, ProjectsPathTXT())))
         End Using
