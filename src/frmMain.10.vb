@@ -209,10 +209,10 @@ Partial Public Class frmMain
                                        Optional lvOther As ListView = Nothing) As Boolean
         Dim bFile As Boolean = False
         Dim bFold As Boolean = False
-        ' b2Lists is True when there is no lvOther, a rename within one panel. Is2Lists marks a
+        ' bOneList is True when there is no lvOther, a rename within one panel. bTwoLists marks a
         ' move into lvOther's folder.
-        Dim b2Lists As Boolean = (lvOther Is Nothing)
-        Dim Is2Lists As Boolean = Not (b2Lists)
+        Dim bOneList As Boolean = (lvOther Is Nothing)
+        Dim bTwoLists As Boolean = Not (bOneList)
         Dim isMove As Boolean = False
         Dim moveResult As Boolean = True
         Dim iTopIndex As Integer
@@ -241,8 +241,8 @@ Partial Public Class frmMain
         End If
 
         Select Case True
-            Case Is2Lists : dFold = lvOther.Items(0).Name
-            Case b2Lists : dFold = fdn
+            Case bTwoLists : dFold = lvOther.Items(0).Name
+            Case bOneList : dFold = fdn
         End Select
         iTopIndex = lv.TopItem.Index
         sTopName = lv.TopItem.Name
@@ -253,12 +253,12 @@ Partial Public Class frmMain
             fExt = .SubItems(1).Tag
         End With
         Select Case True
-            Case b2Lists
+            Case bOneList
                 ' The comparison ignores case, so a case-only rename returns False.
                 If String.Compare(sNewName, sBaseName, True) = 0 Then
                     Return False '                           Так как это одна и та же локальная папка
                 End If
-            Case Is2Lists
+            Case bTwoLists
         End Select
         If fExt.Length > 0 Then
             fExt = "." & fExt
@@ -283,7 +283,7 @@ Partial Public Class frmMain
             Return False
         End If
 
-        MainStatus(IIf(b2Lists, RENAMING_3P, MOVING_3P))
+        MainStatus(IIf(bOneList, RENAMING_3P, MOVING_3P))
         mbMoveRename = True '                                              Идёт перемещение
 
         moveResult = MoveRenameEntry(ffn, dfn, bFile, bFold)
@@ -305,8 +305,8 @@ Partial Public Class frmMain
             End If
             lvi = Nothing
             Select Case True
-                Case Is2Lists : lvi = lvOther.Items(dfn)
-                Case b2Lists
+                Case bTwoLists : lvi = lvOther.Items(dfn)
+                Case bOneList
                     lvi = lv.Items(dfn)
                     ' Falls back to the old key when the new name is not in the refilled list.
                     If lvi Is Nothing Then
@@ -324,7 +324,7 @@ Partial Public Class frmMain
             End If
             ' Scrolling to the last item and then back to the old top item restores the old top
             ' row when the renamed item lay below it.
-            If (b2Lists) AndAlso (iTopIndex < iIndex) Then
+            If (bOneList) AndAlso (iTopIndex < iIndex) Then
                 nIndex = lv.Items.Count - 1
                 lv.Items(nIndex).EnsureVisible()
                 lv.Items(sTopName).EnsureVisible()
@@ -527,7 +527,7 @@ Partial Public Class frmMain
         Dim ffnContBack As String
         Dim iReplaced As Integer
         Dim currentCont As String
-        Dim dScan As String
+        Dim ffnCont As String
         Dim temp As String
         Dim NeedRestoreCont As Boolean
 
@@ -646,9 +646,9 @@ Partial Public Class frmMain
         If NeedRestoreCont Then
             For Each lvi As ListViewItem In lvCons.Items
                 If lvi.SubItems(5).Text.Equals(relNewPath) Then
-                    dScan = lvi.Name
-                    UpdateArraysConsRefs(dScan, , ffnRefOld, ffnRefNew)
-                    UpdateArrayFilesListNew(CStr(lvi.Tag), dScan, ffnRefOld, ffnRefNew, "") 'Проект в целом
+                    ffnCont = lvi.Name
+                    UpdateArraysConsRefs(ffnCont, , ffnRefOld, ffnRefNew)
+                    UpdateArrayFilesListNew(CStr(lvi.Tag), ffnCont, ffnRefOld, ffnRefNew, "") 'Проект в целом
                 End If
             Next
             RelativePathUpdate(lvRefs, relOldPath, relNewPath)
@@ -656,14 +656,14 @@ Partial Public Class frmMain
             MainStatus(RESTORE_CONTAINERS_3P)
             For Each lvi As ListViewItem In lvCons.Items
                 If lvi.SubItems(5).Text.Equals(relNewPath) Then
-                    dScan = lvi.Name
-                    ffnContBack = FileNameWithIndex(dScan, lvi.Index)
+                    ffnCont = lvi.Name
+                    ffnContBack = FileNameWithIndex(ffnCont, lvi.Index)
                     ffnBack = PathCombine(pathBack, ffnContBack)
 
-                    FileMove(ffnBack, dScan, False)
+                    FileMove(ffnBack, ffnCont, False)
 
-                    UpdateArrayFilesListNew(CStr(lvi.Tag), dScan, "", "", "") '                                  Проект в целом
-                    EqualItemsUpdate(lvCons, dScan, "", lvi.ForeColor, relOldPath)
+                    UpdateArrayFilesListNew(CStr(lvi.Tag), ffnCont, "", "", "") '                                  Проект в целом
+                    EqualItemsUpdate(lvCons, ffnCont, "", lvi.ForeColor, relOldPath)
                 End If
             Next
             ReferencesReplace = 0

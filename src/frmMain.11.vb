@@ -525,7 +525,7 @@ Partial Public Class frmMain
     Private Sub FillingListViewConsOrRefs(ByRef lv As ListView)
         Dim arr(,) As String
         Dim j As Integer
-        Dim bSelectedItemIsFolder, bSelectedItemIsFile, bShow, bDistinct, bWasShowIam, bWasShowIamOLE, bWasShowIptOLE,
+        Dim bSelectedItemIsFolder, bSelectedItemIsFile, bMissing, bDistinct, bWasShowIam, bWasShowIamOLE, bWasShowIptOLE,
             bWasShowIptIpt, bWasShowIptIam, bWasShowIdw As Boolean
         Dim iMaxFiles, iLen, i, iControlColumn, iRelativeColumn As Integer
         Dim lvItems(), lvi As ListViewItem
@@ -658,7 +658,7 @@ Partial Public Class frmMain
                 If bDistinct AndAlso Array.IndexOf(arrFilesDistinct, gConRef(iRelativeColumn, g)) > -1 Then Continue For
 
                 ' Проверяем, помечен ли файл как отсутствующий
-                bShow = gConRef(3, g).Equals("miss")
+                bMissing = gConRef(3, g).Equals("miss")
 
                 sb.Length = 0
                 'Расширение файла - основа ключа иконки
@@ -672,8 +672,8 @@ Partial Public Class frmMain
                         ' The icon key gets "base" when the container is a .ipt file, then
                         ' gConRef(2) and the "miss" mark from gConRef(3). ListViewItemAdd colours
                         ' an item red when its key contains "miss".
-                        Dim sAP20 As String = IIf(gConRef(0, g) Like "*.[iI][pP][tT]", "base", "")
-                        sb.Append(sAP20).Append(gConRef(2, g))
+                        Dim sBase As String = IIf(gConRef(0, g) Like "*.[iI][pP][tT]", "base", "")
+                        sb.Append(sBase).Append(gConRef(2, g))
                     End If
                     sb.Append(gConRef(3, g))
                 ElseIf iRelativeColumn = 0 Then
@@ -711,10 +711,10 @@ Partial Public Class frmMain
                 If iRelativeColumn = 0 Then
                     ' Missing containers are never listed. Missing references are counted and then
                     ' filtered by the checkboxes below.
-                    If bShow Then Continue For
+                    If bMissing Then Continue For
                 ElseIf iRelativeColumn = 1 Then
                     iCountFiles += 1
-                    If bShow Then
+                    If bMissing Then
                         iCountMissRefs += 1
                     Else
                         iCountExistsRefs += 1
@@ -723,8 +723,8 @@ Partial Public Class frmMain
                     Dim ariIsAiFile As Boolean = gConRef(iRelativeColumn, g) Like "*.[iI][dDpPaA][wWtTmM]"
                     Dim ariNoFilterFilesAI As Boolean = chkFilesAI.Checked And ariIsAiFile
                     Dim ariNoFilterFilesNoAI As Boolean = chkFilesNoAI.Checked And Not ariIsAiFile
-                    Dim ariNoFilterRefsExists As Boolean = chkExistsRefs.Checked And Not bShow
-                    Dim ariNoFilterRefsMissing As Boolean = chkMissingRefs.Checked And bShow
+                    Dim ariNoFilterRefsExists As Boolean = chkExistsRefs.Checked And Not bMissing
+                    Dim ariNoFilterRefsMissing As Boolean = chkMissingRefs.Checked And bMissing
 
                     ' An entry is shown only if at least one file-type box and at least one
                     ' exists/missing box allow it. Clearing both boxes of a group hides every

@@ -214,14 +214,14 @@ Partial Public Class frmMain
         Dim iNFoundFile As Int32 = -1
         ' File name and mask are both upper-cased, so the Like match ignores case. For example,
         ' "*.ipt" finds "A.IPT".
-        Dim sFMUP As String = sFindMask.ToUpper
+        Dim sFindMaskUpper As String = sFindMask.ToUpper
         Dim sFileName As String
 
         For Each sFileName In mArrAiFiles
-            If Path.GetFileName(sFileName).ToUpper Like sFMUP Then
+            If Path.GetFileName(sFileName).ToUpper Like sFindMaskUpper Then
                 iNFoundFile += 1
                 arrSFoundFiles(iNFoundFile) = sFileName
-            End If 'Path.GetFileName(sFileName).ToUpper Like sFMUP
+            End If 'Path.GetFileName(sFileName).ToUpper Like sFindMaskUpper
         Next sFileName
 
         ' With no match the result is Nothing, not an empty array.

@@ -75,7 +75,7 @@ Partial Public Class frmMain
             FileLogAppend("Begining session  BelveVex " & gsAppVer)
             FileLogAppend("Программа запущена пользователем " & sFileAutor)
 
-            If MessExcl(APP_RUN_BY_YSER & sFileAutor.ToLower & "." & vbCrLf & "Во избежание ошибок не допускается" & vbCrLf _
+            If MessExcl(APP_ALREADY_RUN_BY_USER & sFileAutor.ToLower & "." & vbCrLf & "Во избежание ошибок не допускается" & vbCrLf _
                 & "запуск более одного экземпляра программы." & vbCrLf & vbCrLf & "Продолжить работу в режиме ""Только чтение""?",  _
                 MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No Then
 
@@ -128,7 +128,7 @@ Partial Public Class frmMain
         gsAppTitle = "Брагин Коммандер " & gsAppVer & "  " & "[" & gsProjectsPath & "]" & IIf(gbReadOnly, READ_ONLY, "")
 
         Me.Text = gsAppTitle
-        tsbAppVer.Text = СURR_VER_AI & sVerAI
+        tsbAppVer.Text = CURR_VER_AI & sVerAI
         ComboBoxProjDropDownHeight()
 
         Dim bFindFiles As Boolean = False
@@ -359,7 +359,7 @@ Partial Public Class frmMain
             GoTo ExitFind
         End If
 
-        Dim iIamNetib As Integer = -1
+        Dim iAiFilesLast As Integer = -1
 
         ' Sized for every file found and trimmed once the design files are counted. It is trimmed
         ' only when at least one was kept.
@@ -394,8 +394,8 @@ Partial Public Class frmMain
                         Continue For
                     End If
 
-                    iIamNetib += 1
-                    mArrAiFiles(iIamNetib) = isName
+                    iAiFilesLast += 1
+                    mArrAiFiles(iAiFilesLast) = isName
 
                 End If
 
@@ -430,13 +430,13 @@ Partial Public Class frmMain
             cbPjR.EndUpdate()
             cbPjL.EndUpdate()
 
-            If iIamNetib > -1 Then ReDim Preserve mArrAiFiles(iIamNetib)
+            If iAiFilesLast > -1 Then ReDim Preserve mArrAiFiles(iAiFilesLast)
 
         Catch ex As Exception
         End Try
 
-        lvCons.Items(0).Text = "Найдено файлов Autodesk Inventor — " & (iIamNetib + 1).ToString
-        lvRefs.Items(0).Text = "Найдено файлов Autodesk Inventor — " & (iIamNetib + 1).ToString
+        lvCons.Items(0).Text = "Найдено файлов Autodesk Inventor — " & (iAiFilesLast + 1).ToString
+        lvRefs.Items(0).Text = "Найдено файлов Autodesk Inventor — " & (iAiFilesLast + 1).ToString
         Me.Refresh()
         ' ==================================================
 

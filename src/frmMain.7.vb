@@ -190,21 +190,21 @@ Partial Public Class frmMain
             If Not DirectoryDelete(sFilePathOld, True, True, gbRequestToDelete) Then GoTo TheExit
         End If
         If Not ArrayIsEmpty(aiFiles) Then
-            Dim i As Integer, beg As Boolean = False
+            Dim i As Integer, bModelRemoved As Boolean = False
             For i = 0 To aiFiles.GetUpperBound(0)
                 If aiFiles(i) Like "*.[iI][dDpPaA][wWtTmM]" Then
                     Call UpdateArrayAiFiles(aiFiles(i), "")
                     Call UpdateArraysConsRefs(aiFiles(i), "", "", "", False)
                     DateSizePath = modWorkWithFiles.DateSizePath(aiFiles(i))
                     Call modCommon.UpdateArrayFilesListNew(DateSizePath, "", "", "", "")
-                    ' beg records that at least one model file was removed. The project list and
+                    ' bModelRemoved records that at least one model file was removed. The project list and
                     ' log are written only in that case.
-                    If beg = False Then
-                        beg = True
+                    If bModelRemoved = False Then
+                        bModelRemoved = True
                     End If
                 End If
             Next i
-            If beg Then
+            If bModelRemoved Then
                 Call FileWriteProjectsPathTXT()
                 Call FileLogAppend("Удаление файла  " & sFilePathOld)
             End If
@@ -397,29 +397,29 @@ TheExit:
     End Sub
     Private Sub mnuFileRefOLERemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileRefOLERemove.Click, popupFileRefOLERemove.Click
         If MyBaseLoad() Then Exit Sub
-        Dim Refer As String, Ole As String, LVOleButts As ListViewItem, lvi As Boolean = False, FileNameExtension As String, _
+        Dim sDateSizePath As String, ffnOle As String, lviOle As ListViewItem, bRemoved As Boolean = False, FileNameExtension As String, _
             FilePathName As String
-        For Each LVOleButts In lvRefs.SelectedItems
-            Ole = LVOleButts.Name
+        For Each lviOle In lvRefs.SelectedItems
+            ffnOle = lviOle.Name
             ' Rows naming idw, ipt or iam files are skipped, so only OLE references are removed.
-            If Ole Like "*.[iI][dDpPaA][wWtTmM]" Then Continue For
-            FileNameExtension = LVOleButts.SubItems(5).Text
+            If ffnOle Like "*.[iI][dDpPaA][wWtTmM]" Then Continue For
+            FileNameExtension = lviOle.SubItems(5).Text
             FilePathName = gsProjectsPath & FileNameExtension
             ' Take the date-size-path key before the file changes.
-            Refer = modWorkWithFiles.DateSizePath(FilePathName)
+            sDateSizePath = modWorkWithFiles.DateSizePath(FilePathName)
             Me.Refresh()
-            If ReferencesOLEDeleted(FilePathName, Ole) > 0 Then
+            If ReferencesOLEDeleted(FilePathName, ffnOle) > 0 Then
                 If AppExit() Then Exit Sub
-                Call UpdateArraysConsRefs(FilePathName, "", Ole, "", False)
-                Call modCommon.UpdateArrayFilesListNew(Refer, FilePathName, Ole, "", "")
-                LVOleButts.Remove()
-                Call FileLogAppend("Удаление ссылки  " & Ole & "  в файле  " & FilePathName)
-                ' lvi records that any reference was removed, so the project list is saved once
+                Call UpdateArraysConsRefs(FilePathName, "", ffnOle, "", False)
+                Call modCommon.UpdateArrayFilesListNew(sDateSizePath, FilePathName, ffnOle, "", "")
+                lviOle.Remove()
+                Call FileLogAppend("Удаление ссылки  " & ffnOle & "  в файле  " & FilePathName)
+                ' bRemoved records that any reference was removed, so the project list is saved once
                 ' after the loop.
-                If Not lvi Then lvi = True
+                If Not bRemoved Then bRemoved = True
             End If
         Next
-        If lvi Then Call FileWriteProjectsPathTXT()
+        If bRemoved Then Call FileWriteProjectsPathTXT()
     End Sub
     Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
         ' Closing the main form ends the program in frmMain_FormClosed, which logs the end of the
@@ -442,19 +442,19 @@ TheExit:
         ' Panels read the file kind from column 1; the other lists derive it from the extension of
         ' the item text. Any other kind is deselected.
         If (FocListView Is lvL) Or (FocListView Is lvR) Then
-            Dim ExFrom As ListViewItem, TypeFile As String
-            For Each ExFrom In FocListView.Items
-                TypeFile = ExFrom.SubItems(1).Text.ToLower()
+            Dim lviFile As ListViewItem, TypeFile As String
+            For Each lviFile In FocListView.Items
+                TypeFile = lviFile.SubItems(1).Text.ToLower()
                 If TypeFile = ICON_IAM Then
-                    ExFrom.Selected = bAssm
+                    lviFile.Selected = bAssm
                 ElseIf TypeFile = ICON_IPT Then
-                    ExFrom.Selected = bPart
+                    lviFile.Selected = bPart
                 ElseIf TypeFile = ICON_IDW Then
-                    ExFrom.Selected = bDraw
+                    lviFile.Selected = bDraw
                 Else
-                    ExFrom.Selected = False
+                    lviFile.Selected = False
                 End If
-            Next ExFrom
+            Next lviFile
             Call FoldsFilesCount(FocListView)
             Call ListViewItemSelect(FocListView)
         Else

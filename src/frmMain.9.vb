@@ -162,8 +162,8 @@ Partial Public Class frmMain
 		Dim bFileExists, bFileSubMenusEnabled, bDirExists, bDirIsEmpty As Boolean
 		Dim bFileOpenUsEnabled, bFileOrContainer, bFileMakeDirEnabled, bFileRenameEnabled As Boolean
 		Dim bFileCopyEnabled, bFileMoveEnabled, bFileDeleteEnabled, bHardDisabled As Boolean
-		Dim bContainerOnly, bThingContainer As Boolean
-		Dim bListViewThing, bListViewRefer As Boolean
+		Dim bContainerOnly, bIsUsed As Boolean
+		Dim bListViewCons, bListViewRefer As Boolean
 		Dim sPath, sPathUsing, sPnum, sPnumOld As String
 		Dim lvitem As ListViewItem
 		Dim sCutFilePath, sIsUsed As String
@@ -176,18 +176,18 @@ Partial Public Class frmMain
 		If lv.SelectedItems(0).SubItems.Count < 2 Then Return False
 
 		bHardDisabled = lv.Name Like MASK_LV_LR
-		bListViewThing = lv.Name.Equals(LV_CONS)
+		bListViewCons = lv.Name.Equals(LV_CONS)
 		bListViewRefer = lv.Name.Equals(LV_REFS)
-		mnuFileShow.Visible = bListViewThing Or bListViewRefer
-		popupFileShow.Visible = bListViewThing Or bListViewRefer
+		mnuFileShow.Visible = bListViewCons Or bListViewRefer
+		popupFileShow.Visible = bListViewCons Or bListViewRefer
 		mnuFileOpenUsing.Visible = bListViewRefer
 		popupFileOpenUsing.Visible = bListViewRefer
 		mnuFileShowUsing.Visible = bListViewRefer
 		popupFileShowUsing.Visible = bListViewRefer
-		mnuFileOpenRefer.Visible = bListViewThing
-		popupFileOpenRefer.Visible = bListViewThing
-		mnuFileShowRefer.Visible = bListViewThing
-		popupFileShowRefer.Visible = bListViewThing
+		mnuFileOpenRefer.Visible = bListViewCons
+		popupFileOpenRefer.Visible = bListViewCons
+		mnuFileShowRefer.Visible = bListViewCons
+		popupFileShowRefer.Visible = bListViewCons
 		' Visibility is set before this return, so the show and open items match the list view
 		' even while loading or during a replace check.
 		If MyBaseLoad Then Return False
@@ -203,11 +203,11 @@ Partial Public Class frmMain
 		sCutFilePath = IIf(sPathUsing.IndexOf(":") < 0, gsProjectsPath & sPathUsing, sPathUsing)
 		sIsUsed = lvitem.SubItems(5).Text
 		bContainerOnly = sIsUsed.Equals(NOT_USED) Or sIsUsed.Length = 0
-		bThingContainer = sIsUsed.Equals(IS_USED)
+		bIsUsed = sIsUsed.Equals(IS_USED)
 		' The pattern matches three-letter extensions starting with i, such as .ipt, .iam and
 		' .idw, in any letter case.
 		bFileSubMenusEnabled = sPath Like "*.[iI][dDpPaA][wWtTmM]"
-		bFileOrContainer = bFileSubMenusEnabled Or bThingContainer
+		bFileOrContainer = bFileSubMenusEnabled Or bIsUsed
 		bFileExists = FileExists(sPath, False)
 		bDirExists = DirectoryExists(sPath, False)
 		bFileOpenUsEnabled = FileExists(sCutFilePath, False)
@@ -419,12 +419,12 @@ Ending:
 		' A nameless first item means there is nothing to check, and 0 is returned.
 		If lvCons.Items(0).Name.Length = 0 Then Exit Function
 		Try
-			Dim iReplace, iObvious, iReplaceOne, iContainersWithRefsCount As Integer
-			Dim lvItemCons, lvItemScan, lvItemObvious As ListViewItem
+			Dim iReplace, iNoRep, iReplaceOne, iContainersWithRefsCount As Integer
+			Dim lvItemCons, lvItemScan, lvItemNoRep As ListViewItem
 			Dim sFfnCons, sIcoKeyLeft3 As String
 
 			iReplaceOne = 0
-			iObvious = 0
+			iNoRep = 0
 			lvCons.Columns(0).ImageKey = ICON_USING
 			lvCons.Refresh()
 			For Each lvItemCons In lvCons.Items
@@ -481,9 +481,9 @@ Ending:
 					Next
 					GoTo vse
 				End If
-				For Each lvItemObvious In lvCons.Items.Find(sFfnCons, False)
-					iObvious += 1
-					lvItemObvious.ImageKey = sIcoKeyLeft3 & SUFF_NOREP
+				For Each lvItemNoRep In lvCons.Items.Find(sFfnCons, False)
+					iNoRep += 1
+					lvItemNoRep.ImageKey = sIcoKeyLeft3 & SUFF_NOREP
 				Next
 vse:
 				lvItemScan.ForeColor = lvCons.ForeColor
@@ -501,7 +501,7 @@ ext:			lvCons.Refresh()
 				If iReplaceOne = lvCons.Items.Count Then
 					.ImageKey = ICON_REFS_REPLACEABLE
 					mbRefsReplaceable = True
-				ElseIf iObvious > 0 Then
+				ElseIf iNoRep > 0 Then
 					.ImageKey = ICON_REFS_NOREPLACEABLE
 					mbRefsReplaceable = False
 				Else

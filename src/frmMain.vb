@@ -160,11 +160,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Const SUB_DESI As Integer = 7
 
-    ''' <summary>
-    ''' The leading С is the Cyrillic letter, so every reference must use that same character; a
-    ''' Latin C names a different, undeclared identifier.
-    ''' </summary>
-    Private Const СURR_VER_AI As String = "Текущая версия Autodesk Inventor "
+    Private Const CURR_VER_AI As String = "Текущая версия Autodesk Inventor "
     Private Const SELECT_NEW_REFERENCE As String = "Выбор новой ссылки"
     ''' <summary>
     ''' An OpenFileDialog filter is description|pattern pairs, so joining these two needs a "|"
@@ -225,7 +221,7 @@ Partial Public Class frmMain
     Private Const REFERENCE_NOT_REPLACED As String = "Ссылка не заменена"
     Private Const READ_ONLY As String = " - Только чтение"
     Private Const APP_RUN_BY_USER As String = "Программа запущена пользователем"
-    Private Const APP_RUN_BY_YSER As String = "Программа уже запущена пользователем "
+    Private Const APP_ALREADY_RUN_BY_USER As String = "Программа уже запущена пользователем "
     ''' <summary>
     ''' Inside the literal a doubled "" yields one quote mark in the shown text.
     ''' </summary>

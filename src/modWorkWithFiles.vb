@@ -244,7 +244,7 @@ Module modWorkWithFiles
 
     Dim sPctLength As String
     Dim iCon As Integer = -1
-    Dim iCon_gSn As Integer = 0
+    Dim iProcShown As Integer = 0
     Dim iProc As Integer = 0
     Dim iConsCount As Integer = -1
     Dim iRefsCount As Integer = -1
@@ -256,7 +256,7 @@ Module modWorkWithFiles
     sPctLength = Format(FORMAT_0_0) & S1_PROC_S1
 
     iProc = 0
-    iCon_gSn = 0
+    iProcShown = 0
 
     ' Only the last dimension of a two-dimensional array can be changed by ReDim Preserve. That is
     ' why rows are indexed by the second dimension. The table is preallocated here and trimmed to
@@ -313,7 +313,7 @@ Module modWorkWithFiles
 
         ' The captions are refreshed only when the value has grown since the last shown value, so
         ' the form is not repainted on every file.
-        If iProc > iCon_gSn Then
+        If iProc > iProcShown Then
 
           Dim psProc As String = Format(iProc / 10, FORMAT_0_0) & S1_PROC_S1
           oUsingItem.Text = SEARCH_CONTAINERS & psProc
@@ -322,7 +322,7 @@ Module modWorkWithFiles
           oUsingItemSearchTime.Text = SEARCH_TIME_PPP & ppp
           oRefsItemSearchTime.Text = SEARCH_TIME_PPP & ppp
           frmMain.Text = psProc & gsAppTitle
-          iCon_gSn = iProc
+          iProcShown = iProc
         End If
 
         If AppExit() Then Exit Sub
@@ -715,7 +715,7 @@ CloseDocument:
   ''' <summary>
   ''' Returns False for Nothing or "", and True when the string has any text.
   ''' </summary>
-  Public Function StringIsEmpty(ByVal sString As String) As Boolean
+  Public Function StringHasText(ByVal sString As String) As Boolean
 
     ' As System.String = «Nothing» 
     If sString Is Nothing Then Return False
