@@ -528,7 +528,7 @@ Partial Public Class frmMain
         Dim bSelectedItemIsFolder, bSelectedItemIsFile, bMissing, bDistinct, bWasShowIam, bWasShowIamOLE, bWasShowIptOLE,
             bWasShowIptIpt, bWasShowIptIam, bWasShowIdw As Boolean
         Dim iMaxFiles, iLen, i, iControlColumn, iRelativeColumn As Integer
-        Dim lvItems(), lvi As ListViewItem
+        Dim lvItems() As ListViewItem
         Dim sImageKey, sTitle As String
         Dim sb As StringBuilder
         Dim sNotFoundText As String

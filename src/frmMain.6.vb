@@ -53,7 +53,7 @@ Partial Public Class frmMain
         gsAppPath = Application.StartupPath
 
         Dim sVer As String = Application.ProductVersion
-        Dim saVer() As String = sVer.Split(CChar("."))
+        Dim saVer() As String = sVer.Split("."c)
 
         If saVer(1).Length = 1 Then saVer(1) = "0" & saVer(1)
 
@@ -187,14 +187,13 @@ Partial Public Class frmMain
         lvR.HideSelection = (msLastActivePanelName.Equals(LV_L))
 
         ' Позиционирование на первом элементе списка файлов
-        Const conLeft As Boolean = True
-        If lvL.HideSelection = conLeft Then
+        If lvL.HideSelection Then
 
             ' Needs at least one item in the panel, or Item(0) throws.
             lvR.Items.Item(0).Selected = True
             lvR.Items.Item(0).Focused = True
 
-        ElseIf lvR.HideSelection = conLeft Then
+        ElseIf lvR.HideSelection Then
 
             lvL.Items.Item(0).Selected = True
             lvL.Items.Item(0).Focused = True

@@ -20,7 +20,7 @@ Partial Public Class frmMain
             Case lvR.HideSelection
                 lv = lvR
         End Select
-        Dim fullname As String = CType(sender, Object).Tag
+        Dim fullname As String = sender.Tag
         Dim directory As String = System.IO.Path.GetDirectoryName(fullname)
         Call GoToDirectory(lv, directory, False)
         ' Find without subitems matches the item Name, which holds the full path.
@@ -341,7 +341,6 @@ TheExit:
             "  в файле  " & FilePathName)
 
         ' замена атрибута файла на "Используется"
-        LVFiles = Nothing
         ' Mark the new target as used in whichever panel lists it. Only NOT_USED is changed.
         LVFiles = lvL.Items.Find(FileNameNew, False)
         If Not ArrayIsEmpty(LVFiles) Then

@@ -67,17 +67,15 @@ Partial Public Class frmMain
 		lblPanel.BackColor = Color.FromName(COLOR_LABEL_INACTIVE)
 	End Sub
 	Friend Function ActivePanel() As ListView
-		Dim bHideSelectFalse As Boolean = False
 		' The active panel is the one whose HideSelection is False, because a panel's GotFocus sets
 		' the other's to True. If neither is False, Nothing is returned.
-		If bHideSelectFalse = lvL.HideSelection Then Return lvL
-		If bHideSelectFalse = lvR.HideSelection Then Return lvR
+		If Not lvL.HideSelection Then Return lvL
+		If Not lvR.HideSelection Then Return lvR
 		Return Nothing
 	End Function
 	Private Function GetPanel(ByVal sender As Object, ByVal oObjL As Object, ByVal oObjR As Object) As ListView
-		Dim bBln As Boolean = True
-		If bBln = (sender Is oObjL) Then Return lvL
-		If bBln = (sender Is oObjR) Then Return lvR
+		If sender Is oObjL Then Return lvL
+		If sender Is oObjR Then Return lvR
 		Return Nothing
 	End Function
 #End Region

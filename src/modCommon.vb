@@ -160,13 +160,12 @@ Module modCommon
         If pt.Length = 0 Then Return False
 
         Dim ptExpl As String = ""
-        Dim isFile As Boolean = True
 
         ' A file opens its containing folder in Explorer, a folder opens itself. An empty or
         ' missing path returns False without starting anything.
-        If isFile = FileExists(pt, False) Then
+        If FileExists(pt, False) Then
             ptExpl = System.IO.Path.GetDirectoryName(pt)
-        ElseIf isFile = DirectoryExists(pt, False) Then
+        ElseIf DirectoryExists(pt, False) Then
             ptExpl = pt
         Else : Return False
         End If

@@ -359,12 +359,12 @@ Module modWorkWithFiles
               If arrProjectsPathTXT(m).IndexOf(S2_PNUM_S1) = ZERO Then
 
                 sbPartNmbr.Remove(ZERO, sbPartNmbr.Length)
-                sbPartNmbr.Append(arrProjectsPathTXT(m).ToString.Substring(S2_PNUM_S1.Length))
+                sbPartNmbr.Append(arrProjectsPathTXT(m).Substring(S2_PNUM_S1.Length))
 
               ElseIf arrProjectsPathTXT(m).IndexOf(S2_DESI_S1) = ZERO Then
 
                 sbDesign.Remove(ZERO, sbDesign.Length)
-                sbDesign.Append(arrProjectsPathTXT(m).ToString.Substring(S2_DESI_S1.Length))
+                sbDesign.Append(arrProjectsPathTXT(m).Substring(S2_DESI_S1.Length))
 
               Else
 
@@ -394,8 +394,8 @@ Module modWorkWithFiles
 
                 ' Сохраняем ссылку, признак подавления и признак отсутствия.
                 gConRef(REF_PATH, iCon) = ffn
-                gConRef(REF_SUPP, iCon) = CType(IIf(bSuppressedNew, SUPP, ""), String)
-                gConRef(REF_MISS, iCon) = CType(IIf(bAiFileMissing, MISS, ""), String)
+                gConRef(REF_SUPP, iCon) = IIf(bSuppressedNew, SUPP, "")
+                gConRef(REF_MISS, iCon) = IIf(bAiFileMissing, MISS, "")
 
                 If Not bRefFound Then
                   bRefFound = True
@@ -504,8 +504,8 @@ Module modWorkWithFiles
                   iCon += 1
                   gConRef(REF_PATH, iCon) = sRefFFN
                   gConRef(REF_CONT_PATH, iCon) = arrAiFiles(i)
-                  gConRef(REF_SUPP, iCon) = CType(IIf(bSuppressedNew, SUPP, ""), String)
-                  gConRef(REF_MISS, iCon) = CType(IIf(bAiFileMissing, MISS, ""), String)
+                  gConRef(REF_SUPP, iCon) = IIf(bSuppressedNew, SUPP, "")
+                  gConRef(REF_MISS, iCon) = IIf(bAiFileMissing, MISS, "")
 
                   ' Добавляем в массив gArrFilesListNew() значения.
                   iFilesListNewIndex = FilesListNewNextIndex(iFilesListNewIndex)
@@ -545,8 +545,8 @@ Module modWorkWithFiles
                   iCon += 1
                   gConRef(REF_PATH, iCon) = sRefFFN
                   gConRef(REF_CONT_PATH, iCon) = arrAiFiles(i)
-                  gConRef(REF_SUPP, iCon) = CType(IIf(bSuppressedNew, SUPP, ""), String)
-                  gConRef(REF_MISS, iCon) = CType(IIf(bAiFileMissing, MISS, ""), String)
+                  gConRef(REF_SUPP, iCon) = IIf(bSuppressedNew, SUPP, "")
+                  gConRef(REF_MISS, iCon) = IIf(bAiFileMissing, MISS, "")
 
                   ' Добавляем в массив gArrFilesListNew() ссылку.
                   iFilesListNewIndex = FilesListNewNextIndex(iFilesListNewIndex)
@@ -862,9 +862,7 @@ CloseDocument:
 
       ' Возвращаем PartNumber из списка файлов.
 
-      Dim iFileNameIndexInList As Integer
-      Dim sFileStrings As Object = DateSizePath(ffn)
-      iFileNameIndexInList = Array.IndexOf(gArrFilesListNew, sFileStrings)
+      Dim iFileNameIndexInList As Integer = Array.IndexOf(gArrFilesListNew, DateSizePath(ffn))
 
       If iFileNameIndexInList > -1 Then
 
@@ -909,9 +907,7 @@ CloseDocument:
 
       ' Возвращаем конструктора из списка файлов.
 
-      Dim iFileNameIndexInList As Integer
-      Dim sFileStrings As Object = DateSizePath(ffn)
-      iFileNameIndexInList = Array.IndexOf(gArrFilesListNew, sFileStrings)
+      Dim iFileNameIndexInList As Integer = Array.IndexOf(gArrFilesListNew, DateSizePath(ffn))
 
       If iFileNameIndexInList > -1 Then
 
@@ -923,9 +919,7 @@ CloseDocument:
           If gArrFilesListNew(i).IndexOf(S2_DESI_S1) = ZERO Then
 
             ' Конструктор без префикса.
-            Dim sDesigner As String = gArrFilesListNew(i).Substring(S2_DESI_S1.Length)
-
-            Return sDesigner
+            Return gArrFilesListNew(i).Substring(S2_DESI_S1.Length)
 
           End If
 
@@ -1281,9 +1275,7 @@ CloseDocument:
 
     ' Загружаем список файлов "W:\DATA\TeldenexFilesList.txt" в сети.
     MainStatus(LOAD_FILES_LIST)
-    Dim arrObjects() As String = Nothing
-
-    arrObjects = TeldenexFilesList("")
+    Dim arrObjects() As String = TeldenexFilesList("")
 
     ' Проверяем наличие списка файлов, полученного из файла "W:\DATA\TeldenexFilesList.txt".
     If ArrayIsEmpty(arrObjects) Then
@@ -1339,7 +1331,7 @@ CloseDocument:
     Dim sDate As String = FileGetLastWriteTime(ffn)
     Dim sFileLen As String = GetFileLen(ffn)
 
-    Return sDate & " " & sFileLen.ToString & S1_AST_S1 & ffn
+    Return sDate & " " & sFileLen & S1_AST_S1 & ffn
 
   End Function
 
@@ -1890,7 +1882,6 @@ CloseDocument:
     Dim iSeconds As Integer
     Dim iMin As Integer
 
-    iEndTime = 0
     iEndTime = SecondsNow()
 
     iSearchTime = iEndTime - iStartTime
