@@ -54,9 +54,9 @@ Partial Public Class frmMain
             With lvi
                 ' Every item with this path as Name is updated, not only the first.
                 If .Name.Equals(ffn, StringComparison.CurrentCultureIgnoreCase) Then
-                    .SubItems(4).Text = PartNumberForListView(ffn, .SubItems(1).Tag, sNewPnum)
-                    .SubItems(2).Text = sSize
-                    .SubItems(3).Text = sDate
+                    .SubItems(SUB_PNUM).Text = PartNumberForListView(ffn, .SubItems(SUB_TYPE).Tag, sNewPnum)
+                    .SubItems(SUB_SIZE).Text = sSize
+                    .SubItems(SUB_DATE).Text = sDate
                 End If
             End With
         Next
@@ -93,7 +93,7 @@ Partial Public Class frmMain
     ''' [2].ipt" gives "A" &amp; ULINE2 &amp; "1 [2]". Needs a focused item.
     ''' </summary>
     Private Function FileNameFromPartNumber(lv As ListView) As String '                      На входе - обозначение детали. Сформировать ему имя файла
-        Dim sPnum As String = lv.FocusedItem.SubItems(4).Text.Replace("•", "")
+        Dim sPnum As String = lv.FocusedItem.SubItems(SUB_PNUM).Text.Replace("•", "")
         Dim ffn As String = lv.FocusedItem.Name
         Dim fnName As String = _
             sPnum.Replace("""", "''").Replace("*", "_").Replace("/", ULINE2).Replace("\", "_").Replace(":", "_") _
@@ -196,7 +196,7 @@ Partial Public Class frmMain
             FileSubMenusEnabled(lvPanel)
             mbGoToFold = False
         Else
-            MessExcl("Не найдена папка: " & VB.Chr(13) & VB.Chr(10) & fdn, MessageBoxButtons.OK)
+            MessExcl("Не найдена папка: " & vbCrLf & fdn, MessageBoxButtons.OK)
         End If
 
         'Берём относительные пути
@@ -250,7 +250,7 @@ Partial Public Class frmMain
         With lvi
             sBaseName = .Text.Trim
             ffn = .Name
-            fExt = .SubItems(1).Tag
+            fExt = .SubItems(SUB_TYPE).Tag
         End With
         Select Case True
             Case bOneList
@@ -271,7 +271,7 @@ Partial Public Class frmMain
         dfn = PathCombine(dFold, sNewName & fExt)
 
         If bFile AndAlso FileExists(dfn, False) Then
-            MessExcl("Файл с именем" & VB.Chr(13) & VB.Chr(10) & dfn & VB.Chr(13) & VB.Chr(10) & _
+            MessExcl("Файл с именем" & vbCrLf & dfn & vbCrLf & _
                      "уже существует", MessageBoxButtons.OK)
             Return moveResult
         End If
@@ -428,11 +428,11 @@ Partial Public Class frmMain
 
         If ffnRefOld.Length > 0 Then
             For i = 0 To gConRef.GetUpperBound(1)
-                If gConRef(0, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) _
-                    AndAlso gConRef(1, i).Equals(ffnRefOld, StringComparison.CurrentCultureIgnoreCase) Then
+                If gConRef(REF_CONT_PATH, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) _
+                    AndAlso gConRef(REF_PATH, i).Equals(ffnRefOld, StringComparison.CurrentCultureIgnoreCase) Then
 
-                    gConRef(1, i) = ffnRefNew
-                    gConRef(3, i) = "" '                                                Чтобы после переименования
+                    gConRef(REF_PATH, i) = ffnRefNew
+                    gConRef(REF_MISS, i) = "" '                                                Чтобы после переименования
                 Else '                                                                  не загорался значок "Повтор"
                 End If
             Next
@@ -446,23 +446,23 @@ Partial Public Class frmMain
             If ffnContNew.Length > 0 Then
                 If bContCopy Then
                     For i = 0 To gConRef.GetUpperBound(1)
-                        If gConRef(0, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
+                        If gConRef(REF_CONT_PATH, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
                             ' The For end value is fixed when the loop starts, so rows appended
                             ' here are not revisited. ReDim Preserve may only grow the last
                             ' dimension, hence the (field, row) layout.
                             iContTemp = gConRef.GetUpperBound(1) + 1
-                            ReDim Preserve gConRef(3, iContTemp)
-                            gConRef(0, iContTemp) = ffnContNew
-                            gConRef(1, iContTemp) = gConRef(1, i)
-                            gConRef(2, iContTemp) = gConRef(2, i)
-                            gConRef(3, iContTemp) = gConRef(3, i)
+                            ReDim Preserve gConRef(REF_MAX, iContTemp)
+                            gConRef(REF_CONT_PATH, iContTemp) = ffnContNew
+                            gConRef(REF_PATH, iContTemp) = gConRef(REF_PATH, i)
+                            gConRef(REF_SUPP, iContTemp) = gConRef(REF_SUPP, i)
+                            gConRef(REF_MISS, iContTemp) = gConRef(REF_MISS, i)
                             ConToArray(mArrAiCons, ffnContNew)
                         End If
                     Next
                 Else
                     For i = 0 To gConRef.GetUpperBound(1)
-                        If gConRef(0, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
-                            gConRef(0, i) = ffnContNew
+                        If gConRef(REF_CONT_PATH, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
+                            gConRef(REF_CONT_PATH, i) = ffnContNew
                         End If
                     Next
                     UpdateArrayAiCons(ffnCont, ffnContNew)
@@ -472,13 +472,13 @@ Partial Public Class frmMain
                 ' stay in the array. A reference leaves the refs array only once no remaining
                 ' column names it.
                 For i = 0 To gConRef.GetUpperBound(1)
-                    If gConRef(0, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
-                        gConRef(0, i) = ""
-                        ffnRefTemp = gConRef(1, i)
-                        gConRef(1, i) = ""
+                    If gConRef(REF_CONT_PATH, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
+                        gConRef(REF_CONT_PATH, i) = ""
+                        ffnRefTemp = gConRef(REF_PATH, i)
+                        gConRef(REF_PATH, i) = ""
                         iRefTemp = 0
                         For iRefTemp = 0 To gConRef.GetUpperBound(1)
-                            If gConRef(1, iRefTemp).Equals(ffnRefTemp, StringComparison.CurrentCultureIgnoreCase) Then
+                            If gConRef(REF_PATH, iRefTemp).Equals(ffnRefTemp, StringComparison.CurrentCultureIgnoreCase) Then
                                 Exit For
                             End If
                         Next
@@ -487,13 +487,13 @@ Partial Public Class frmMain
                         If iRefTemp > gConRef.GetUpperBound(1) Then
                             UpdateArrayAiRefs(ffnRefTemp, "")
                         End If
-                        gConRef(2, i) = ""
-                        gConRef(3, i) = ""
-                    ElseIf gConRef(1, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
-                        gConRef(0, i) = ""
-                        gConRef(1, i) = ""
-                        gConRef(2, i) = ""
-                        gConRef(3, i) = ""
+                        gConRef(REF_SUPP, i) = ""
+                        gConRef(REF_MISS, i) = ""
+                    ElseIf gConRef(REF_PATH, i).Equals(ffnCont, StringComparison.CurrentCultureIgnoreCase) Then
+                        gConRef(REF_CONT_PATH, i) = ""
+                        gConRef(REF_PATH, i) = ""
+                        gConRef(REF_SUPP, i) = ""
+                        gConRef(REF_MISS, i) = ""
                     End If
                 Next
                 UpdateArrayAiRefs(ffnCont, "")
@@ -580,7 +580,7 @@ Partial Public Class frmMain
             End If
             ' Containers already showing the new relative path are skipped. They are the ones
             ' selected later for commit or restore.
-            If lvi.SubItems(5).Text.Equals(relNewPath) Then
+            If lvi.SubItems(SUB_PATH_OTHER).Text.Equals(relNewPath) Then
                 Continue For
             End If
             temp = lvi.ImageKey
@@ -645,7 +645,7 @@ Partial Public Class frmMain
         'Обновление массивов
         If NeedRestoreCont Then
             For Each lvi As ListViewItem In lvCons.Items
-                If lvi.SubItems(5).Text.Equals(relNewPath) Then
+                If lvi.SubItems(SUB_PATH_OTHER).Text.Equals(relNewPath) Then
                     ffnCont = lvi.Name
                     UpdateArraysConsRefs(ffnCont, , ffnRefOld, ffnRefNew)
                     UpdateArrayFilesListNew(CStr(lvi.Tag), ffnCont, ffnRefOld, ffnRefNew, "") 'Проект в целом
@@ -655,7 +655,7 @@ Partial Public Class frmMain
         Else
             MainStatus(RESTORE_CONTAINERS_3P)
             For Each lvi As ListViewItem In lvCons.Items
-                If lvi.SubItems(5).Text.Equals(relNewPath) Then
+                If lvi.SubItems(SUB_PATH_OTHER).Text.Equals(relNewPath) Then
                     ffnCont = lvi.Name
                     ffnContBack = FileNameWithIndex(ffnCont, lvi.Index)
                     ffnBack = PathCombine(pathBack, ffnContBack)

@@ -16,8 +16,8 @@ Partial Public Class frmMain
     Private Sub RelativePathUpdate(ByVal lv As ListView, ByVal sRelPathOld As String, ByVal sRelPathNew As String)
         Try
             For Each lvi As ListViewItem In lv.Items
-                If lvi.SubItems(5).Text.Equals(sRelPathOld, StringComparison.CurrentCultureIgnoreCase) Then
-                    lvi.SubItems(5).Text = sRelPathNew
+                If lvi.SubItems(SUB_PATH_OTHER).Text.Equals(sRelPathOld, StringComparison.CurrentCultureIgnoreCase) Then
+                    lvi.SubItems(SUB_PATH_OTHER).Text = sRelPathNew
                 End If
             Next lvi
         Catch ex As Exception
@@ -44,7 +44,7 @@ Partial Public Class frmMain
             Try
                 ' Sub-item 5 is the cell ListViewItemAdd fills from arr(9) for container/reference
                 ' entries.
-                lvi.SubItems(5).Text = sRelRef
+                lvi.SubItems(SUB_PATH_OTHER).Text = sRelRef
             Catch ex As Exception
                 MessExce("EqualItemsUpdate", ex)
             End Try
@@ -84,7 +84,7 @@ Partial Public Class frmMain
             Optional ByVal sDirOther As String = "", Optional ByVal lvOther As ListView = Nothing)
         ' Each array is 12 rows (0..11) by one column per entry. FillingArray re-dimensions the
         ' column count, so the single column here is only a starting size.
-        Dim arr(11, 0) As String
+        Dim arr(F_MAX, 0) As String
         Dim arrOther(11, 0) As String
         ' The cursor is switched and restored only if it was the default one. A caller that
         ' already shows the wait cursor keeps it when this method returns.
@@ -227,22 +227,22 @@ Partial Public Class frmMain
         End Select
         maxItems += 1
 
-        ReDim arr(11, maxItems)
+        ReDim arr(F_MAX, maxItems)
 
         ' Column 0 is always the ".." entry. arr(8, 0) holds the listed directory itself, so going
         ' up starts from sDir.
-        arr(0, 0) = DIR_UP
-        arr(1, 0) = ""
-        arr(2, 0) = FOLDER
-        arr(3, 0) = Directory.GetLastWriteTime(sDir).ToString
+        arr(F_NAME, 0) = DIR_UP
+        arr(F_EXTE, 0) = ""
+        arr(F_SIZE, 0) = FOLDER
+        arr(F_TIME, 0) = Directory.GetLastWriteTime(sDir).ToString
 
-        arr(4, 0) = ""
-        arr(5, 0) = ""
-        arr(6, 0) = ICON_FLD_EXP
-        arr(8, 0) = sDir
+        arr(F_PNUM, 0) = ""
+        arr(F_DESI, 0) = ""
+        arr(F_ICON, 0) = ICON_FLD_EXP
+        arr(F_PATH, 0) = sDir
 
         arr(F_USED, 0) = ""
-        arr(11, 0) = ""
+        arr(F_REFS, 0) = ""
 
         Try
             If maxFolders >= 0 Then
@@ -252,19 +252,19 @@ Partial Public Class frmMain
                     ' j is shared by both loops, so file columns follow folder columns in the
                     ' array.
                     j += 1
-                    arr(0, j) = Path.GetFileName(mArrFolds(g))
-                    arr(1, j) = ""
-                    arr(2, j) = FOLDER ' папка
-                    arr(3, j) = Directory.GetLastWriteTime(mArrFolds(g)).ToString
+                    arr(F_NAME, j) = Path.GetFileName(mArrFolds(g))
+                    arr(F_EXTE, j) = ""
+                    arr(F_SIZE, j) = FOLDER ' папка
+                    arr(F_TIME, j) = Directory.GetLastWriteTime(mArrFolds(g)).ToString
 
-                    arr(4, j) = ""  ' Номер детали
-                    arr(5, j) = ""  ' Проектировщик автор
+                    arr(F_PNUM, j) = ""  ' Номер детали
+                    arr(F_DESI, j) = ""  ' Проектировщик автор
                     ' иконка свернутой папки
-                    arr(6, j) = ICON_FLD_COLL
-                    arr(8, j) = mArrFolds(g)
+                    arr(F_ICON, j) = ICON_FLD_COLL
+                    arr(F_PATH, j) = mArrFolds(g)
 
                     arr(F_USED, j) = ""
-                    arr(11, j) = ""
+                    arr(F_REFS, j) = ""
                 Next g
             End If
         Catch ex As Exception
@@ -278,39 +278,39 @@ Partial Public Class frmMain
                 ' j единицу
                 For g As Integer = 0 To maxFiles
                     j += 1
-                    arr(0, j) = Path.GetFileNameWithoutExtension(mArrFiles(g))
+                    arr(F_NAME, j) = Path.GetFileNameWithoutExtension(mArrFiles(g))
                     'для файлов 1-е поле = расширение
                     ' без точки
                     sExt = Path.GetExtension(mArrFiles(g))
                     ' The extension is stored without its leading dot. An empty extension stays
                     ' empty.
                     If sExt.Length > 0 Then sExt = sExt.Substring(1)
-                    arr(1, j) = sExt
+                    arr(F_EXTE, j) = sExt
                     'длина файла
-                    arr(2, j) = FileSize(mArrFiles(g))
-                    arr(3, j) = Directory.GetLastWriteTime(mArrFiles(g)).ToString
+                    arr(F_SIZE, j) = FileSize(mArrFiles(g))
+                    arr(F_TIME, j) = Directory.GetLastWriteTime(mArrFiles(g)).ToString
                     'Fill part number
-                    arr(4, j) = PartNumberFromAiFiles(mArrFiles(g))
+                    arr(F_PNUM, j) = PartNumberFromAiFiles(mArrFiles(g))
                     'Fill designer if option is switched on
                     If mbShowDesi Then
                         ' The designer is looked up only when the option is on, otherwise the cell
                         ' stays empty.
-                        arr(5, j) = modWorkWithFiles.GetDesignerFromFilesList(mArrFiles(g))
+                        arr(F_DESI, j) = modWorkWithFiles.GetDesignerFromFilesList(mArrFiles(g))
                     Else
-                        arr(5, j) = ""
+                        arr(F_DESI, j) = ""
                     End If
                     'полный путь к файлу / папке
-                    arr(8, j) = mArrFiles(g)
+                    arr(F_PATH, j) = mArrFiles(g)
                     ' Для файлов ключ иконки = расширение
-                    arr(6, j) = sExt
+                    arr(F_ICON, j) = sExt
                     ' Not used / is used
-                    arr(F_USED, j) = UsedOrUnused(arr(8, j))
+                    arr(F_USED, j) = UsedOrUnused(arr(F_PATH, j))
                     'Признак не-пустых ссылок/суб-элементов для контейнеров
-                    arr(11, j) = ReferOrNotRefer(arr(8, j))
+                    arr(F_REFS, j) = ReferOrNotRefer(arr(F_PATH, j))
 
                     ' The file's icon is added to ilPanels here, so it exists before
                     ' ListViewItemAdd chooses an ImageKey.
-                    AddIcon(arr(8, j), ilPanels)
+                    AddIcon(arr(F_PATH, j), ilPanels)
                 Next g
             End If
         Catch ex As Exception
@@ -478,7 +478,7 @@ Partial Public Class frmMain
                 Case lvi.Text.Equals(DIR_UP) 'Папка ".." не учитывается
                 ' Folders are told apart by FOLDER in the size cell (sub-item 2). The ".." entry
                 ' is excluded from both counts.
-                Case lvi.SubItems(2).Text.Equals(FOLDER)  'это Папка
+                Case lvi.SubItems(SUB_SIZE).Text.Equals(FOLDER)  'это Папка
                     iFo += 1
                     If lvi.Selected Then
                         iSFo += 1
@@ -573,12 +573,12 @@ Partial Public Class frmMain
 
         ' Устанавливаем значения переменных, индивидуальных 
         ' для ссылок или контейнеров
-        iControlColumn = 0
-        iRelativeColumn = 1
+        iControlColumn = REF_CONT_PATH
+        iRelativeColumn = REF_PATH
         iMaxFiles = gConRef.GetUpperBound(1)
         ' arr is sized for every gConRef entry and trimmed later. Only its last dimension can
         ' change with ReDim Preserve, which is why entries are columns.
-        ReDim arr(11, iMaxFiles)
+        ReDim arr(F_MAX, iMaxFiles)
 
         'Устанавливаем значения переменных, включающих различную обработку в
         'зависимости от типа списка
@@ -600,16 +600,16 @@ Partial Public Class frmMain
             Case LV_CONS
                 ' For containers, the selected file is looked up in the reference column (1) and
                 ' the container column (0) is shown. For references it is the other way round.
-                iControlColumn = 1
-                iRelativeColumn = 0
+                iControlColumn = REF_PATH
+                iRelativeColumn = REF_CONT_PATH
                 sTitle = CONS_S1
                 sImageKey = ICON_USING
                 sNotFoundText = IIf(mbFindWasExec, CONS_NOT_FOUND, CONS_NOT_SEARCHING)
                 bDistinct = Not chkAllCons.Checked
 
             Case LV_REFS
-                iControlColumn = 0
-                iRelativeColumn = 1
+                iControlColumn = REF_CONT_PATH
+                iRelativeColumn = REF_PATH
                 sTitle = REFS_S1
                 sImageKey = ICON_REFER
                 sNotFoundText = IIf(mbFindWasExec, REFS_NOT_FOUND, REFS_NOT_SEARCHING)
@@ -658,34 +658,34 @@ Partial Public Class frmMain
                 If bDistinct AndAlso Array.IndexOf(arrFilesDistinct, gConRef(iRelativeColumn, g)) > -1 Then Continue For
 
                 ' Проверяем, помечен ли файл как отсутствующий
-                bMissing = gConRef(3, g).Equals("miss")
+                bMissing = gConRef(REF_MISS, g).Equals("miss")
 
                 sb.Length = 0
                 'Расширение файла - основа ключа иконки
                 Dim sExt As String = IO.Path.GetExtension(gConRef(iRelativeColumn, g)).TrimStart("."c)
                 sb.Append(sExt)
 
-                If iRelativeColumn = 1 Then
+                If iRelativeColumn = REF_PATH Then
                     'Это ссылка:
                     ' добавляем к ключу признак базовой детали и признак отсутствия
-                    If gConRef(1, g) Like "*.[iI][aApP][mMtT]" Then
+                    If gConRef(REF_PATH, g) Like "*.[iI][aApP][mMtT]" Then
                         ' The icon key gets "base" when the container is a .ipt file, then
                         ' gConRef(2) and the "miss" mark from gConRef(3). ListViewItemAdd colours
                         ' an item red when its key contains "miss".
-                        Dim sBase As String = IIf(gConRef(0, g) Like "*.[iI][pP][tT]", "base", "")
-                        sb.Append(sBase).Append(gConRef(2, g))
+                        Dim sBase As String = IIf(gConRef(REF_CONT_PATH, g) Like "*.[iI][pP][tT]", "base", "")
+                        sb.Append(sBase).Append(gConRef(REF_SUPP, g))
                     End If
-                    sb.Append(gConRef(3, g))
-                ElseIf iRelativeColumn = 0 Then
+                    sb.Append(gConRef(REF_MISS, g))
+                ElseIf iRelativeColumn = REF_CONT_PATH Then
                     'Контейнер: дополняем ключ типом ссылки
                     'и проверяем, показывать ли такой тип
-                    If gConRef(1, g) Like "*.[iI][aApP][mMtT]" Then
-                        If gConRef(0, g) Like "*.[iI][pP][tT]" Then
+                    If gConRef(REF_PATH, g) Like "*.[iI][aApP][mMtT]" Then
+                        If gConRef(REF_CONT_PATH, g) Like "*.[iI][pP][tT]" Then
                             ' A .ipt container adds the reference's extension to the key. A
                             ' reference that is not an idw/ipt/iam-type file adds "ole".
-                            sb.Append(IO.Path.GetExtension(gConRef(1, g)).Substring(1))
+                            sb.Append(IO.Path.GetExtension(gConRef(REF_PATH, g)).Substring(1))
                         End If
-                    ElseIf Not gConRef(1, g) Like "*.[iI][dDpPaA][wWtTmM]" Then
+                    ElseIf Not gConRef(REF_PATH, g) Like "*.[iI][dDpPaA][wWtTmM]" Then
                         sb.Append("ole")
                     End If
 
@@ -708,11 +708,11 @@ Partial Public Class frmMain
                     End Select
                 End If
 
-                If iRelativeColumn = 0 Then
+                If iRelativeColumn = REF_CONT_PATH Then
                     ' Missing containers are never listed. Missing references are counted and then
                     ' filtered by the checkboxes below.
                     If bMissing Then Continue For
-                ElseIf iRelativeColumn = 1 Then
+                ElseIf iRelativeColumn = REF_PATH Then
                     iCountFiles += 1
                     If bMissing Then
                         iCountMissRefs += 1
@@ -737,25 +737,25 @@ Partial Public Class frmMain
                 j += 1
 
                 'Column 0
-                arr(0, j) = RelativePath(gConRef(iRelativeColumn, g))
+                arr(F_NAME, j) = RelativePath(gConRef(iRelativeColumn, g))
                 'Column 1
-                arr(1, j) = sExt
+                arr(F_EXTE, j) = sExt
                 'Column 2
-                arr(2, j) = ""
+                arr(F_SIZE, j) = ""
                 'Column 3
-                arr(3, j) = ""
+                arr(F_TIME, j) = ""
                 'Column 4
-                arr(4, j) = PartNumberFromAiFiles(gConRef(iRelativeColumn, g))
+                arr(F_PNUM, j) = PartNumberFromAiFiles(gConRef(iRelativeColumn, g))
                 'Column 5
-                arr(5, j) = ""
+                arr(F_DESI, j) = ""
                 'Column 6 icoKEY
-                arr(6, j) = sb.ToString
+                arr(F_ICON, j) = sb.ToString
                 'Column 7. Это ForeColor
-                arr(7, j) = oColor.ToString
+                arr(F_COLR, j) = oColor.ToString
                 'FileFullName
-                arr(8, j) = gConRef(iRelativeColumn, g)
+                arr(F_PATH, j) = gConRef(iRelativeColumn, g)
                 'KeyFileFullName
-                arr(9, j) = RelativePath(gConRef(iControlColumn, g))
+                arr(F_PATH_OTHER, j) = RelativePath(gConRef(iControlColumn, g))
 
                 If bDistinct Then
                     iFilesDistinct += 1
@@ -766,17 +766,17 @@ Partial Public Class frmMain
 
         If j > -1 Then
             ' arr is trimmed to the j + 1 entries actually filled.
-            ReDim Preserve arr(11, j)
+            ReDim Preserve arr(F_MAX, j)
         Else
             j = 0
             ' When nothing matched, one empty column is kept so that lvItems gets a single
             ' placeholder item.
-            ReDim arr(11, 0)
+            ReDim arr(F_MAX, 0)
         End If
 
         ReDim lvItems(j)
         iLen = 0
-        If arr(8, 0) Is Nothing Then
+        If arr(F_PATH, 0) Is Nothing Then
             lvItems(0) = New ListViewItem
             ' The "not found" text is shown only when no references were counted. If references
             ' exist but all are filtered out, the placeholder stays blank.
@@ -874,35 +874,35 @@ Partial Public Class frmMain
     ''' <param name="arrF">Массив файлов, из которого берутся значения для Item-а</param>
     ''' <param name="i">Индекс Item-а</param>
     Private Sub ListViewItemAdd(ByRef lvItem As ListViewItem, ByVal ilIcons As ImageList, ByRef arrF(,) As String, ByVal i As Integer)
-        Dim sNewIcon As String = arrF(6, i)
+        Dim sNewIcon As String = arrF(F_ICON, i)
         With lvItem
             ' Files-panel entries always have a size or date (the ".." entry has FOLDER in row 2).
             ' Container/reference entries have both empty, which selects the other layout.
-            If arrF(2, i).Length > 0 Or arrF(3, i).Length > 0 Then  'Item of a files panel
+            If arrF(F_SIZE, i).Length > 0 Or arrF(F_TIME, i).Length > 0 Then  'Item of a files panel
                 .SubItems.AddRange(mColPanel)
-                .SubItems(1).Text = arrF(1, i)
-                .SubItems(5).Text = arrF(F_USED, i)
-                .SubItems(6).Text = arrF(11, i)
-                .SubItems(7).Text = arrF(5, i)
+                .SubItems(SUB_TYPE).Text = arrF(F_EXTE, i)
+                .SubItems(SUB_USED).Text = arrF(F_USED, i)
+                .SubItems(SUB_REFS).Text = arrF(F_REFS, i)
+                .SubItems(SUB_DESI).Text = arrF(F_DESI, i)
             Else                                  'Item of the containers or references list
                 .SubItems.AddRange(mColConsRefs)
-                If arrF(7, i).Equals(COLOR_GRAY_TEXT, StringComparison.CurrentCultureIgnoreCase) Then
+                If arrF(F_COLR, i).Equals(COLOR_GRAY_TEXT, StringComparison.CurrentCultureIgnoreCase) Then
                     .ForeColor = Drawing.Color.FromKnownColor(System.Drawing.KnownColor.GrayText)
                 Else
                     .ForeColor = IIf(sNewIcon.IndexOf("miss") < 0, Drawing.Color.FromKnownColor(System.Drawing.KnownColor.WindowText), Drawing.Color.Red)
                 End If
-                .SubItems(5).Text = arrF(9, i)
+                .SubItems(SUB_PATH_OTHER).Text = arrF(F_PATH_OTHER, i)
             End If
-            .SubItems(0).Text = arrF(0, i)
-            .SubItems(1).Tag = arrF(1, i)
-            .SubItems(2).Text = arrF(2, i)
-            .SubItems(3).Text = arrF(3, i)
-            .SubItems(4).Text = PartNumberForListView(arrF(8, i), arrF(1, i), arrF(4, i))
+            .SubItems(SUB_NAME).Text = arrF(F_NAME, i)
+            .SubItems(SUB_TYPE).Tag = arrF(F_EXTE, i)
+            .SubItems(SUB_SIZE).Text = arrF(F_SIZE, i)
+            .SubItems(SUB_DATE).Text = arrF(F_TIME, i)
+            .SubItems(SUB_PNUM).Text = PartNumberForListView(arrF(F_PATH, i), arrF(F_EXTE, i), arrF(F_PNUM, i))
             ' Items are keyed by full path, so Items.Find(ffn) in
             ' EqualItemsUpdate/EqualItemsDelete locates them.
-            .Name = arrF(8, i)      ' This is full path to file. We use .Find(s) instead .Items.Items("key")
-            .ToolTipText = arrF(8, i)
-            AddIcon(arrF(8, i), ilIcons)
+            .Name = arrF(F_PATH, i)      ' This is full path to file. We use .Find(s) instead .Items.Items("key")
+            .ToolTipText = arrF(F_PATH, i)
+            AddIcon(arrF(F_PATH, i), ilIcons)
             ' Falls back to ICON_NO_EXT when the image list has no image for the key.
             If ilIcons.Images.ContainsKey(sNewIcon) Then
                 .ImageKey = sNewIcon

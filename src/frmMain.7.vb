@@ -240,12 +240,12 @@ Partial Public Class frmMain
         ' Recompute the used/unused column in both panels, since the deletion removed references.
         Dim lvitem As ListViewItem
         For Each lvitem In lvFrom.Items
-            lvitem.SubItems(5).Text = UsedOrUnused(lvitem.Name)
+            lvitem.SubItems(SUB_USED).Text = UsedOrUnused(lvitem.Name)
         Next lvitem
         Dim lvitem2 As ListViewItem
         If lvTo IsNot Nothing Then
             For Each lvitem2 In lvTo.Items
-                lvitem2.SubItems(5).Text = UsedOrUnused(lvitem2.Name)
+                lvitem2.SubItems(SUB_USED).Text = UsedOrUnused(lvitem2.Name)
             Next lvitem2
         End If
 TheExit:
@@ -280,7 +280,7 @@ TheExit:
         If Not ListViewFocused(lv, sFocusedPath, Nothing, "") Then Exit Sub
         If lv.FocusedItem Is Nothing Then Exit Sub
         ' Strip the bullet marker shown in the column before offering the value for editing.
-        sPartNumberOld = lv.FocusedItem.SubItems(4).Text.Replace("•", "")
+        sPartNumberOld = lv.FocusedItem.SubItems(SUB_PNUM).Text.Replace("•", "")
         sPartNumber = FocusKept(Function() InputBox(INPUT_PART_NUMBER, "Модель Коммандер " & gsAppVer, sPartNumberOld, -1, -1))
         ' An empty answer, which is also what Cancel returns, leaves the part number unchanged.
         ' Clearing it goes through mnuFileDeletePnum with "".
@@ -298,7 +298,7 @@ TheExit:
         Dim FileName As String = lvRefs.FocusedItem.Name, _
             DateSizePath As String, FileNameNew As String, refItem As ListViewItem, _
             LVFiles() As ListViewItem, ReplResult As Integer, extension As String = System.IO.Path.GetExtension(FileName), _
-            FileNameExtension As String = lvRefs.FocusedItem.SubItems(5).Text, _
+            FileNameExtension As String = lvRefs.FocusedItem.SubItems(SUB_PATH_OTHER).Text, _
             FilePathName As String = gsProjectsPath & FileNameExtension, _
             DirectoryName As String = System.IO.Path.GetDirectoryName(FileName)
         With ofdFile
@@ -344,13 +344,13 @@ TheExit:
         ' Mark the new target as used in whichever panel lists it. Only NOT_USED is changed.
         LVFiles = lvL.Items.Find(FileNameNew, False)
         If Not ArrayIsEmpty(LVFiles) Then
-            With LVFiles(0).SubItems(5)
+            With LVFiles(0).SubItems(SUB_USED)
                 If .Text.Equals(NOT_USED) Then .Text = IS_USED
             End With
         End If
         LVFiles = lvR.Items.Find(FileNameNew, False)
         If Not ArrayIsEmpty(LVFiles) Then
-            With LVFiles(0).SubItems(5)
+            With LVFiles(0).SubItems(SUB_USED)
                 If .Text.Equals(NOT_USED) Then .Text = IS_USED
             End With
         End If
@@ -358,7 +358,7 @@ TheExit:
         ' Of all rows for the old target, only those from this referencing file are touched.
         LVFiles = lvRefs.Items.Find(FileName, False)
         For Each refItem In LVFiles
-            If refItem.SubItems(5).Text.Equals(FileNameExtension, StringComparison.CurrentCultureIgnoreCase) Then
+            If refItem.SubItems(SUB_PATH_OTHER).Text.Equals(FileNameExtension, StringComparison.CurrentCultureIgnoreCase) Then
                 ' With chkExistsRefs checked, the row is rewritten to point at the new file;
                 ' otherwise it is removed.
                 If chkExistsRefs.Checked Then
@@ -369,7 +369,7 @@ TheExit:
                         .ForeColor = Color.FromKnownColor(KnownColor.WindowText)
                         .ImageKey = System.IO.Path.GetExtension(FileNameNew).Substring(1) & prefix
                         .Name = FileNameNew
-                        .SubItems(4).Text = PartNumberForListView(FileNameNew, .SubItems(1).Tag, part)
+                        .SubItems(SUB_PNUM).Text = PartNumberForListView(FileNameNew, .SubItems(SUB_TYPE).Tag, part)
                         .Text = RelativePath(FileNameNew)
                     End With
                 Else
@@ -402,7 +402,7 @@ TheExit:
             ffnOle = lviOle.Name
             ' Rows naming idw, ipt or iam files are skipped, so only OLE references are removed.
             If ffnOle Like "*.[iI][dDpPaA][wWtTmM]" Then Continue For
-            FileNameExtension = lviOle.SubItems(5).Text
+            FileNameExtension = lviOle.SubItems(SUB_PATH_OTHER).Text
             FilePathName = gsProjectsPath & FileNameExtension
             ' Take the date-size-path key before the file changes.
             sDateSizePath = modWorkWithFiles.DateSizePath(FilePathName)
@@ -443,7 +443,7 @@ TheExit:
         If (FocListView Is lvL) Or (FocListView Is lvR) Then
             Dim lviFile As ListViewItem, TypeFile As String
             For Each lviFile In FocListView.Items
-                TypeFile = lviFile.SubItems(1).Text.ToLower()
+                TypeFile = lviFile.SubItems(SUB_TYPE).Text.ToLower()
                 If TypeFile = ICON_IAM Then
                     lviFile.Selected = bAssm
                 ElseIf TypeFile = ICON_IPT Then

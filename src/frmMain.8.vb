@@ -206,14 +206,14 @@ Partial Public Class frmMain
 
         For Each lvi In lvL.Items
             With lvi
-                .SubItems(7).Text = IIf(mbShowDesi, _
+                .SubItems(SUB_DESI).Text = IIf(mbShowDesi, _
                         GetDesignerFromFilesList(.Name), "")
             End With
         Next
 
         For Each lvi In lvR.Items
             With lvi
-                .SubItems(7).Text = IIf(mbShowDesi, _
+                .SubItems(SUB_DESI).Text = IIf(mbShowDesi, _
                                GetDesignerFromFilesList(.Name), "")
             End With
         Next

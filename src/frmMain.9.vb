@@ -194,12 +194,12 @@ Partial Public Class frmMain
 		sPath = lvitem.Name
 		' Column 4 holds the part number with a "•" marker, which is stripped so it can be
 		' compared with the value read from the file.
-		sPnumOld = lvitem.SubItems(4).Text.Replace("•", "")
-		sPathUsing = lvitem.SubItems(5).Text
+		sPnumOld = lvitem.SubItems(SUB_PNUM).Text.Replace("•", "")
+		sPathUsing = lvitem.SubItems(SUB_PATH_OTHER).Text
 		' A path without a drive colon is relative to gsProjectsPath. For example, "Sub\a.iam"
 		' becomes gsProjectsPath & "Sub\a.iam".
 		sCutFilePath = IIf(sPathUsing.IndexOf(":") < 0, gsProjectsPath & sPathUsing, sPathUsing)
-		sIsUsed = lvitem.SubItems(5).Text
+		sIsUsed = lvitem.SubItems(SUB_USED).Text
 		bContainerOnly = sIsUsed.Equals(NOT_USED) Or sIsUsed.Length = 0
 		bIsUsed = sIsUsed.Equals(IS_USED)
 		' The pattern matches three-letter extensions starting with i, such as .ipt, .iam and
