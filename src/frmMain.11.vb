@@ -5,10 +5,10 @@ Imports System.Text
 Partial Public Class frmMain
     Inherits Form
 
-#Region "Ęîďčđîâŕíčĺ ôŕéëîâ, ďŕíĺëĺé"
+#Region "Копирование файлов, панелей"
 
     ''' <summary>
-    ''' Not used!!!
+    ''' Replaces the "Relative path" cell of the items that hold sRelPathOld
     ''' </summary>
     ''' <param name="lv">ListView, в котором обновляются ячейки относительного пути</param>
     ''' <param name="sRelPathOld">Старый относительный путь к файлу/папке в ячейке ListView</param>

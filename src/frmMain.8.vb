@@ -46,7 +46,7 @@ Partial Public Class frmMain
         SettsShowDropDown(mnuSettsAutoFind)
     End Sub
 
-    Private Sub mnuSettsCheckBeforeReplce_CheckedChanged( _
+    Private Sub mnuSettsCheckBeforeReplace_CheckedChanged( _
             ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles mnuSettsCheckBeforeReplace.CheckedChanged
 

@@ -535,9 +535,9 @@ ext:			lvCons.Refresh()
 		Next
 	End Sub
 #End Region
-#Region "Test"
+#Region "Part numbers"
 	'
-	' Test
+	' Part numbers
 	'
 	Private Sub SetPartsNumbers(ByVal oListView As ListView, Optional ByVal sEditPnum As String = Nothing)
 		Dim sListViewItemPath, sNewPnum As String
