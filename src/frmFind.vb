@@ -38,7 +38,7 @@ Public Class frmFind
         Dim aFiles As String() = frmMain.FoundFiles(cbFindMask.Text)
         If modCommon.ArrayIsEmpty(aFiles) Then
             ' The placeholder row has no Name, so selecting it finds no file and shows no preview.
-            Dim FilesNotFoundItem As ListViewItem = lvFiles.Items.Add(FILES_NOT_FOUND)
+            lvFiles.Items.Add(FILES_NOT_FOUND)
         Else
             Dim ThisFile As String
             Dim ThisItem As ListViewItem
