@@ -85,7 +85,7 @@ Partial Public Class frmMain
         ' Each array is 12 rows (0..11) by one column per entry. FillingArray re-dimensions the
         ' column count, so the single column here is only a starting size.
         Dim arr(F_MAX, 0) As String
-        Dim arrOther(11, 0) As String
+        Dim arrOther(F_MAX, 0) As String
         ' The cursor is switched and restored only if it was the default one. A caller that
         ' already shows the wait cursor keeps it when this method returns.
         Dim bNeedRestoreDefaultCursor As Boolean = Me.Cursor Is Cursors.Default
@@ -467,7 +467,7 @@ Partial Public Class frmMain
     ''' Вывод в метку панели количества всех и выделенных папок/файлов
     ''' </summary>
     Private Sub FoldsFilesCount(ByVal lv As ListView)
-        Dim ilblCount As Label = LabelCount(lv)
+        Dim lblCount As Label = LabelCount(lv)
         Dim iFo As Integer = 0
         Dim iSFo As Integer = 0
         Dim iFi As Integer = 0
@@ -491,7 +491,7 @@ Partial Public Class frmMain
             End Select
         Next lvi
         ' For folders and for files, the selected count is written first and the total second.
-        ilblCount.Text = FOLDS_COLON & iSFo.ToString & S_FOR_S & iFo.ToString & ", файлов: " & iSFi.ToString & S_FOR_S & iFi.ToString
+        lblCount.Text = FOLDS_COLON & iSFo.ToString & S_FOR_S & iFo.ToString & ", файлов: " & iSFi.ToString & S_FOR_S & iFi.ToString
         ' Вывод в строку статуса относительного пути
         If lv.SelectedItems.Count > 0 Then
             With lv.SelectedItems(0)

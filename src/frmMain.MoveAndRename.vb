@@ -99,14 +99,14 @@ Partial Public Class frmMain
             sPnum.Replace("""", "''").Replace("*", "_").Replace("/", ULINE2).Replace("\", "_").Replace(":", "_") _
                  .Replace("?", "_").Replace("<", "_").Replace(">", "_").Replace("|", "_")
         Dim fExt As String = Path.GetExtension(ffn)
-        Dim bName As String = Path.GetFileNameWithoutExtension(ffn)
-        Dim bExt As String = ""
+        Dim sName As String = Path.GetFileNameWithoutExtension(ffn)
+        Dim sSuffix As String = ""
 
-        If bName Like "*[[]*[]]" Then
-            bExt = bName.Substring(bName.LastIndexOf("["))
+        If sName Like "*[[]*[]]" Then
+            sSuffix = sName.Substring(sName.LastIndexOf("["))
         End If
         ' With no suffix, TrimStart removes the lone space.
-        Return fnName & (" " & bExt).TrimStart
+        Return fnName & (" " & sSuffix).TrimStart
     End Function
 
     Private Sub lblF_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles lblFileRename.MouseDown, lblFileCopy.MouseDown, lblFileMove.MouseDown, lblFileMakeDir.MouseDown, lblFileDelete.MouseDown, lblAltF4.MouseDown

@@ -322,7 +322,7 @@ Partial Public Class frmMain
 		' rename.
 		FileSubMenusEnabled(lv)
 		If mbMoveRename Then Exit Sub
-		mbListViewItemSlect = True
+		mbListViewItemSelect = True
 		Try
 			If lv Is Nothing Then GoTo Ending
 			If lv.SelectedItems.Count = 0 Then GoTo Ending
@@ -342,9 +342,9 @@ Partial Public Class frmMain
 		Catch ex As Exception
 			MessExce("ListViewItemSelect", ex)
 		End Try
-' Every path, including a caught exception, clears mbListViewItemSlect here.
+' Every path, including a caught exception, clears mbListViewItemSelect here.
 Ending:
-		mbListViewItemSlect = False
+		mbListViewItemSelect = False
 	End Sub
 	Private Sub ShowImage(ByVal sPath As String)
 		If sPath Like "*.[iI][dDpPaA][wWtTmM]" And mbShowImage Then
@@ -400,7 +400,7 @@ Ending:
 		lvRefs.EndUpdate()
 		If bCursorArrow Then Cursor = Cursors.Default
 	End Sub
-	Private Sub FillingListViewConsOrRefs2(ByVal lv As ListView)
+	Private Sub RefillListViewConsOrRefs(ByVal lv As ListView)
 		Dim bCursorArrow As Boolean = (Cursor = Cursors.Default)
 
 		If bCursorArrow Then Cursor = Cursors.WaitCursor

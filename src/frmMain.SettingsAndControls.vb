@@ -564,7 +564,7 @@ Partial Public Class frmMain
         Handles chkConsWithFileName.CheckedChanged
         Dim chk As CheckBox = sender
         If MyBaseLoad() Then Exit Sub
-        FillingListViewConsOrRefs2(lvCons)
+        RefillListViewConsOrRefs(lvCons)
     End Sub
 
     Private Sub chkAll_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
@@ -582,9 +582,9 @@ Partial Public Class frmMain
 
         Select Case True
             Case sender Is chkAllCons
-                FillingListViewConsOrRefs2(lvCons)
+                RefillListViewConsOrRefs(lvCons)
             Case sender Is chkAllRefs
-                FillingListViewConsOrRefs2(lvRefs)
+                RefillListViewConsOrRefs(lvRefs)
         End Select
     End Sub
 
@@ -610,7 +610,7 @@ Partial Public Class frmMain
         End If
 
         If mbLoad Then Exit Sub
-        FillingListViewConsOrRefs2(lvCons)
+        RefillListViewConsOrRefs(lvCons)
     End Sub
 
     Private Sub chkRefs_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
@@ -625,7 +625,7 @@ Partial Public Class frmMain
                            New Font(.Font, FontStyle.Bold))
         End With
         If MyBaseLoad() Then Exit Sub
-        FillingListViewConsOrRefs2(lvRefs)
+        RefillListViewConsOrRefs(lvRefs)
     End Sub
 
     Private Sub lvL_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) _

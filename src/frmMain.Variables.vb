@@ -44,7 +44,7 @@ Partial Public Class frmMain
     Private mbCopy As Boolean = False
     Private mbMakeDirectory As Boolean = False
     Private mbPanelGotFocus As Boolean = False
-    Private mbListViewItemSlect As Boolean = False
+    Private mbListViewItemSelect As Boolean = False
     Private mbReplaceCheck As Boolean = False
     Private mbReplaceCheckCancel As Boolean = False
     Private mbReplacesReference As Boolean = False
